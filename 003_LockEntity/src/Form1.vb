@@ -65,7 +65,7 @@ Public Class Form1
         co = CoMain1.putLockTEXT(-85, -88.5, "fenvinor", 5, "ＭＳゴシック", 0, 0, 0, 1, 1.0, 0)
         co = CoMain1.putLockTEXT(-85, -95.5, "ソフトウェア事業部", 4, "ＭＳゴシック", 0, 0, 0, 1, 0.8, 0)
 
-        Dim fnam As String = GetAppPath() & "\logo.jpg"
+        Dim fnam As String = Path.Combine(GetAppPath(), "logo.jpg")
         ' The Bitmap constructor throws if logo.jpg is missing from the executable's folder, and
         ' the sheet is then not drawn.
         Dim ImageX As Bitmap = New Bitmap(fnam)

@@ -1,15 +1,8 @@
 Imports System.Math
-Imports CsMain_DATA
+Imports jalleFen.CsMain_DATA
 Partial Public Class coMain
     Inherits System.Windows.Forms.UserControl
 
-    Friend Const PAI As Double = 3.1415926535897931
-    ''' <summary>
-    ''' Coordinate tolerance used by CHECK_POINT, ClipLine and ZOOM_P. NERZERO10 is the angle
-    ''' tolerance in _kVecCalcRotVec.
-    ''' </summary>
-    Friend Const NERZERO As Single = 0.001  'ほぼゼロ
-    Friend Const NERZERO10 As Double = 0.0000000001 'ほぼゼロ
 
 
 #Region "表示・更新"

@@ -10,11 +10,6 @@ Imports System.Drawing.Text
 Partial Public Class coMain
     Inherits System.Windows.Forms.UserControl
 
-    ''' <summary>
-    ''' Coordinate differences smaller than this count as zero. Example: a move of 0.0005 on both
-    ''' axes is treated as no move.
-    ''' </summary>
-    Friend Const NERZERO As Single = 0.001
 
     Private Function SET_USHIRO2() As Boolean
         Dim Acom1() As CsMain_DATA.ENT

@@ -1,13 +1,9 @@
-Imports CsMain_DATA
+Imports jalleFen.CsMain_DATA
 Imports System.Drawing.Printing
 
 Partial Public Class coMain
     Inherits System.Windows.Forms.UserControl
 
-    ''' <summary>
-    ''' Tolerance for treating two coordinates as equal.
-    ''' </summary>
-    Friend Const NERZERO As Single = 0.001
 
     'Windows フォーム デザイナーで必要です。
 

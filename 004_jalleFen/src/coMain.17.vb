@@ -111,6 +111,30 @@ Partial Public Class coMain
         DN
         IMG_UP_DN
     End Enum
+    ''' <summary>
+    ''' The entity TYPE numbers that the put* functions store, under the names GET_ENTITY uses.
+    ''' </summary>
+    Private Enum ENT_TYPE
+        LINE = 1
+        Rect = 2
+        Ellipse = 3
+        YAZI = 4
+        TEXT = 5
+        POLY = 6
+        IMG = 7
+    End Enum
+    ''' <summary>
+    ''' The same TYPE numbers, under the names the mouse-over handle checks use.
+    ''' </summary>
+    Private Enum CM
+        DT_LINE = 1
+        DT_RECT = 2
+        DT_ELLIPSE = 3
+        DT_YAZI = 4
+        DT_M_TEXT = 5
+        DT_FLINE = 6
+        DT_IMAGE = 7
+    End Enum
     '///////////////////////////
     '/////// 印刷
     Private Structure PrintMargin  '余白

@@ -8,8 +8,6 @@ Partial Public Class coMain
     '*****************************************
     'Å@Other
     '*****************************************
-    Friend Const PAI As Double = Math.PI
-    Friend Const PID2 As Double = Math.PI / 2.0#
 
     '******************************************************
     'Å@**

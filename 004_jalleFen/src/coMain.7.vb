@@ -94,6 +94,24 @@ Partial Public Class coMain
 		Return True
 	End Function
 
+	''' <summary>
+	''' Draws DATA as DRAW_ENTITY does on screen, on a page PW by PH whose unit is the millimetre:
+	''' one dot a millimetre, the sheet's centre at the page's centre, no selection marks.
+	''' </summary>
+	Friend Function DRAW_PRINT(ByVal g As Graphics, ByVal DATA() As CsMain_DATA.ENT, ByVal PW As Single, ByVal PH As Single) As Boolean
+		If DATA Is Nothing Then Return False
+		mm_dot = 1
+		VPX = 0
+		VPY = 0
+		Pic.Dock = DockStyle.None
+		Pic.Size = New Size(CInt(PW), CInt(PH))
+		ENT_DATA = CType(DATA.Clone(), CsMain_DATA.ENT())
+		For I As Integer = 0 To ENT_DATA.Length - 1
+			ENT_DATA(I).SFL = False
+		Next
+		Return DRAW_ENTITY(g)
+	End Function
+
 	'ä˘Ç…ìoò^çœÇ›ÇÃêF
 	Private Function GET_COLOR(ByVal CP As Integer) As Color
 

@@ -4,12 +4,6 @@ Imports System.Drawing.Drawing2D
 
 Partial Public Class coMain
     Inherits System.Windows.Forms.UserControl
-    '定数定義
-    ''' <summary>
-    ''' A quarter turn; added to the arrow's direction, it gives the perpendicular used to offset
-    ''' the shaft and head edges.
-    ''' </summary>
-    Friend Const PID2 As Double = 3.141592653589793 / 2
 
 
     ''' <summary>

@@ -1,0 +1,154 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class fmProp2
+    Inherits System.Windows.Forms.Form
+
+    'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Windows フォーム デザイナーで必要です。
+    Private components As System.ComponentModel.IContainer
+
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.Panel1 = New System.Windows.Forms.Panel()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.B_Color1 = New System.Windows.Forms.Button()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.B_Color2 = New System.Windows.Forms.Button()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.TX1 = New System.Windows.Forms.ComboBox()
+        Me.CDL1 = New System.Windows.Forms.ColorDialog()
+        Me.Button2 = New System.Windows.Forms.Button()
+        Me.Button1 = New System.Windows.Forms.Button()
+        Me.Panel1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'Panel1
+        '
+        Me.Panel1.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.Panel1.Controls.Add(Me.Label1)
+        Me.Panel1.Controls.Add(Me.B_Color1)
+        Me.Panel1.Controls.Add(Me.Label2)
+        Me.Panel1.Controls.Add(Me.B_Color2)
+        Me.Panel1.Controls.Add(Me.Label3)
+        Me.Panel1.Controls.Add(Me.TX1)
+        Me.Panel1.Location = New System.Drawing.Point(5, 6)
+        Me.Panel1.Name = "Panel1"
+        Me.Panel1.Size = New System.Drawing.Size(302, 110)
+        Me.Panel1.TabIndex = 0
+        '
+        'Label1
+        '
+        Me.Label1.Location = New System.Drawing.Point(22, 19)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(100, 12)
+        Me.Label1.TabIndex = 1
+        Me.Label1.AutoSize = True
+        Me.Label1.Text = "線色："
+        '
+        'B_Color1
+        '
+        Me.B_Color1.Location = New System.Drawing.Point(120, 15)
+        Me.B_Color1.Name = "B_Color1"
+        Me.B_Color1.Size = New System.Drawing.Size(60, 20)
+        Me.B_Color1.TabIndex = 2
+        Me.B_Color1.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        '
+        'Label2
+        '
+        Me.Label2.Location = New System.Drawing.Point(22, 47)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(100, 12)
+        Me.Label2.TabIndex = 3
+        Me.Label2.AutoSize = True
+        Me.Label2.Text = "塗潰色："
+        '
+        'B_Color2
+        '
+        Me.B_Color2.Location = New System.Drawing.Point(120, 44)
+        Me.B_Color2.Name = "B_Color2"
+        Me.B_Color2.Size = New System.Drawing.Size(60, 20)
+        Me.B_Color2.TabIndex = 4
+        Me.B_Color2.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        '
+        'Label3
+        '
+        Me.Label3.Location = New System.Drawing.Point(22, 75)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(100, 12)
+        Me.Label3.TabIndex = 5
+        Me.Label3.AutoSize = True
+        Me.Label3.Text = "線幅(mm)："
+        '
+        'TX1
+        '
+        Me.TX1.Location = New System.Drawing.Point(120, 72)
+        Me.TX1.Name = "TX1"
+        Me.TX1.Size = New System.Drawing.Size(60, 20)
+        Me.TX1.TabIndex = 6
+        Me.TX1.ImeMode = System.Windows.Forms.ImeMode.Off
+        Me.TX1.Items.AddRange(New Object() {"-", "0", "0.3", "0.5", "1", "1.5", "2", "2.5", "3", "3.5"})
+        Me.TX1.Text = "-"
+        '
+        'CDL1
+        '
+        Me.CDL1.FullOpen = True
+        '
+        'Button2
+        '
+        Me.Button2.Location = New System.Drawing.Point(166, 122)
+        Me.Button2.Name = "Button2"
+        Me.Button2.Size = New System.Drawing.Size(62, 23)
+        Me.Button2.TabIndex = 7
+        Me.Button2.Text = "キャンセル"
+        Me.Button2.UseVisualStyleBackColor = True
+        '
+        'Button1
+        '
+        Me.Button1.Location = New System.Drawing.Point(84, 122)
+        Me.Button1.Name = "Button1"
+        Me.Button1.Size = New System.Drawing.Size(62, 23)
+        Me.Button1.TabIndex = 8
+        Me.Button1.Text = "OK"
+        Me.Button1.UseVisualStyleBackColor = True
+        '
+        'fmProp2
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(313, 150)
+        Me.Controls.Add(Me.Button2)
+        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.Panel1)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "fmProp2"
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = "プロパティ一括変更"
+        Me.Panel1.ResumeLayout(False)
+        Me.Panel1.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents B_Color1 As System.Windows.Forms.Button
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents B_Color2 As System.Windows.Forms.Button
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents TX1 As System.Windows.Forms.ComboBox
+    Friend WithEvents CDL1 As System.Windows.Forms.ColorDialog
+    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+End Class
