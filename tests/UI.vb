@@ -46,6 +46,25 @@ Module UI
     End Function
 
     ''' <summary>
+    ''' Runs a command of c, then answers each of its waits for the mouse with the next action, as
+    ''' a user does once the command asks for a point.
+    ''' </summary>
+    Sub Steps(ByVal c As coMain, ByVal run As Action, ByVal ParamArray acts() As Action)
+        Dim i As Integer = 0
+        Dim op As FieldInfo = GetType(coMain).GetField("OP_GET", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim tm As New Timer With {.Interval = 20}
+        AddHandler tm.Tick, Sub()
+                                If i >= acts.Length Then tm.Stop() : Return
+                                If CInt(op.GetValue(c)) <> -1 Then Return
+                                i += 1
+                                acts(i - 1)()
+                            End Sub
+        tm.Start()
+        run()
+        WaitFor(Function() i >= acts.Length AndAlso CInt(op.GetValue(c)) <> -1)
+    End Sub
+
+    ''' <summary>
     ''' Pumps the message loop until cond holds or the time is up.
     ''' </summary>
     Function WaitFor(ByVal cond As Func(Of Boolean), Optional ByVal ms As Integer = 5000) As Boolean
