@@ -1,7 +1,8 @@
 ''' <summary>
 ''' Prints the drawing. fmPreview2 hands it the entities, the paper size from the printer
 ''' (PRINT_CW, PRINT_CH) and the sheet size (CW, CH), all in mm, and calls PRINT_P once a page
-''' with the page unit set to millimetres. The sheet's centre goes to the paper's centre.
+''' with the page unit set to millimetres. The sheet's centre goes to the paper's centre, at the
+''' sheet's scale.
 ''' </summary>
 Public Class CsMEMO_PRINT
     Public ENT_DATA() As CsMain_DATA.ENT
@@ -11,16 +12,8 @@ Public Class CsMEMO_PRINT
     Public CH As Single
 
     Public Function PRINT_P(ByVal g As Graphics) As Boolean
-        Dim PW As Single = PRINT_CW
-        Dim PH As Single = PRINT_CH
-        ' The page is turned as the sheet is, since the print commands set its orientation from
-        ' the sheet's.
-        If (CW > CH) <> (PW > PH) Then
-            PW = PRINT_CH
-            PH = PRINT_CW
-        End If
         ' The entities are drawn by coMain's own screen routines. That coMain is not disposed:
         ' disposing one clears the command mode that every coMain shares (coMain_ControlRemoved).
-        Return New coMain().DRAW_PRINT(g, ENT_DATA, PW, PH)
+        Return New coMain().DRAW_PRINT(g, ENT_DATA, PRINT_CW, PRINT_CH)
     End Function
 End Class

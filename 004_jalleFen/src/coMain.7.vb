@@ -95,21 +95,31 @@ Partial Public Class coMain
 	End Function
 
 	''' <summary>
-	''' Draws DATA as DRAW_ENTITY does on screen, on a page PW by PH whose unit is the millimetre:
-	''' one dot a millimetre, the sheet's centre at the page's centre, no selection marks.
+	''' Draws DATA as DRAW_ENTITY does on screen, without selection marks, into a picture of a
+	''' page PW by PH mm at 200 dots an inch, with the sheet's centre at the page's centre; the
+	''' picture then fills the page. (A picture, because Mono's printer pages do not scale text
+	''' as they scale lines, nor its previews images by their dots an inch.)
 	''' </summary>
 	Friend Function DRAW_PRINT(ByVal g As Graphics, ByVal DATA() As CsMain_DATA.ENT, ByVal PW As Single, ByVal PH As Single) As Boolean
 		If DATA Is Nothing Then Return False
-		mm_dot = 1
-		VPX = 0
-		VPY = 0
-		Pic.Dock = DockStyle.None
-		Pic.Size = New Size(CInt(PW), CInt(PH))
+		mm_dot = 200 / 25.4F
+		VPX = Pic.Width / 2 / mm_dot - PW / 2
+		VPY = PH / 2 - Pic.Height / 2 / mm_dot
 		ENT_DATA = CType(DATA.Clone(), CsMain_DATA.ENT())
 		For I As Integer = 0 To ENT_DATA.Length - 1
 			ENT_DATA(I).SFL = False
 		Next
-		Return DRAW_ENTITY(g)
+		Using BMP As New Bitmap(CInt(mmTodot(PW)), CInt(mmTodot(PH)))
+			Using BG As Graphics = Graphics.FromImage(BMP)
+				DRAW_ENTITY(BG)
+			End Using
+			Dim PU As GraphicsUnit = g.PageUnit
+			' In the display unit: a hundredth of an inch on a printer's page and on a preview's.
+			g.PageUnit = GraphicsUnit.Display
+			g.DrawImage(BMP, 0, 0, PW / 0.254F, PH / 0.254F)
+			g.PageUnit = PU
+		End Using
+		Return True
 	End Function
 
 	'ä˘Ç…ìoò^çœÇ›ÇÃêF

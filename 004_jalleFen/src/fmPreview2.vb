@@ -161,6 +161,9 @@ Public Class fmPreview2
         PDL1.Document = PRD1
         If PDL1.ShowDialog() = DialogResult.OK Then
             PRD1.PrinterSettings = PDL1.PrinterSettings
+            ' The preview leaves its own controller on PRD1 under Mono, which would print to the
+            ' preview again; the standard one sends the pages to the printer.
+            PRD1.PrintController = New StandardPrintController()
             PRD1.Print()
             ' The window closes only after printing; on cancel it stays open.
             Me.Close()
