@@ -61,7 +61,7 @@ Module UI
                             End Sub
         tm.Start()
         run()
-        WaitFor(Function() i >= acts.Length AndAlso CInt(op.GetValue(c)) <> -1)
+        WaitFor(Function() i >= acts.Length AndAlso CInt(op.GetValue(c)) <> -1 AndAlso Not c.Timer1.Enabled)
     End Sub
 
     ''' <summary>

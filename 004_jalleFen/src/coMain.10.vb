@@ -717,17 +717,16 @@ Partial Public Class coMain
         Next
         ' When every entry is deleted, ENT_DATA becomes Nothing rather than an empty array, and
         ' nothing is redrawn.
-        If MX = 0 Then
-            ENT_DATA = Nothing
-            Return True
-        End If
-
         ENT_DATA = Nothing
-
-        For kk = 0 To ENT.Length - 1
+        For kk = 0 To MX - 1
             ReDim Preserve ENT_DATA(kk)
             ENT_DATA(kk) = ENT(kk)
         Next kk
+        ' The hit tests, the stacking and the undo steps index ENT_DATA by INDEX_ID, so the
+        ' compacted entries are numbered anew and the undo steps of the old numbers dropped.
+        SET_INDEX()
+        UNDO_PT = -1
+        UNDO_DATA = Nothing
         Return True
     End Function
 

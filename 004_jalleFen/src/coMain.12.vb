@@ -582,15 +582,11 @@ Eee1:
 
     End Sub
 
-    Private Sub coMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    ''' <summary>
+    ''' Numbers the entities by their array position, as a new or compacted ENT_DATA needs.
+    ''' </summary>
+    Private Sub SET_INDEX()
         Dim i As Integer
-        Dim COM_INDEX As Integer
-
-        ' Double buffering with all painting done in WM_PAINT prevents flicker on redraw.
-        Me.SetStyle(ControlStyles.DoubleBuffer, True)
-        Me.SetStyle(ControlStyles.UserPaint, True)
-        Me.SetStyle(ControlStyles.AllPaintingInWmPaint, True)
-
         If ENT_DATA Is Nothing Then
             U_INDEX = 0
             G_BASE_ID = 0
@@ -604,6 +600,17 @@ Eee1:
             U_INDEX = ENT_DATA.Length
             G_BASE_ID = ENT_DATA.Length
         End If
+    End Sub
+
+    Private Sub coMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Dim COM_INDEX As Integer
+
+        ' Double buffering with all painting done in WM_PAINT prevents flicker on redraw.
+        Me.SetStyle(ControlStyles.DoubleBuffer, True)
+        Me.SetStyle(ControlStyles.UserPaint, True)
+        Me.SetStyle(ControlStyles.AllPaintingInWmPaint, True)
+
+        SET_INDEX()
 
         ZOOM_ALL()
         SET_LABEL()
