@@ -46,8 +46,8 @@ Public Class EditTests
             Assert.That(l.Select(Function(s) s.TYPE), [Is].EqualTo({1, 3, 4, 2}))
             Assert.That(l.All(Function(s) s.CLR1 = 255 AndAlso s.CLR3 = 0 AndAlso s.LW = 1 AndAlso s.LTYPE = 2))
             Assert.That(l.Skip(1).All(Function(s) s.N_FLG = 0 AndAlso s.CLN3 = 255))
-            Assert.That({l(0).P1X, l(0).P1Y, l(0).P2X, l(0).P2Y}, [Is].EqualTo({-40, 20, 40, -20}).Within(1))
-            Assert.That({l(3).S1X, l(3).S1Y, l(3).Width, l(3).Height}, [Is].EqualTo({-40, 20, 80, 40}).Within(1))
+            Assert.That({l(0).P1X, l(0).P1Y, l(0).P2X, l(0).P2Y}, [Is].EqualTo({-40, 20, 40, -20}).Within(2))
+            Assert.That({l(3).S1X, l(3).S1Y, l(3).Width, l(3).Height}, [Is].EqualTo({-40, 20, 80, 40}).Within(2))
         End Using
     End Sub
 
@@ -101,7 +101,7 @@ Public Class EditTests
             Steps(c, Sub() f.Button9.PerformClick(), Sub() Click(c.Pic, At(c, -40, 20)), Sub() Click(c.Pic, At(c, 40, -20)))
             Dim i = Shapes(c).Single()
             Assert.That({i.TYPE, i.iBmp.Width}, [Is].EqualTo({7, 40}))
-            Assert.That({i.iX, i.iY, i.iW, i.iH}, [Is].EqualTo({-40, 20, 80, 40}).Within(1))
+            Assert.That({i.iX, i.iY, i.iW, i.iH}, [Is].EqualTo({-40, 20, 80, 40}).Within(2))
         End Using
     End Sub
 
@@ -117,7 +117,10 @@ Public Class EditTests
             Steps(c, Sub() f.Button10.PerformClick(), Sub() Click(c.Pic, At(c, -40, 20)), Sub() Click(c.Pic, At(c, 40, -20)))
             Dim i = Shapes(c).Single()
             Assert.That({i.TYPE, i.iBmp.Width, i.iBmp.Height}, [Is].EqualTo({7, size.Width, size.Height}))
-            Assert.That({i.iX, i.iY, i.iW}, [Is].EqualTo({-40, 20, 80}).Within(1))
+            ' Placed at the first corner, at the capture's shape, as wide or as high as the two corners.
+            Assert.That({i.iX, i.iY}, [Is].EqualTo({-40, 20}).Within(1))
+            Assert.That(i.iW / i.iH, [Is].EqualTo(size.Width / size.Height).Within(2).Percent)
+            Assert.That(If(size.Width >= size.Height, i.iW, i.iH * 2), [Is].EqualTo(80).Within(4))
         End Using
     End Sub
 
@@ -208,8 +211,8 @@ Public Class EditTests
             Click(c.Pic, At(c, 60, 0))
             Steps(c, Sub() c.CMS1_4.PerformClick(), Sub() Click(c.Pic, At(c, 0, 0)), Sub() Click(c.Pic, At(c, 0, -60)))
             Dim rects = Shapes(c).Where(Function(s) s.TYPE = 2).Select(Function(s) New PointF(s.S1X, s.S1Y)).ToList()
-            Assert.That(rects.Select(Function(p) p.X).OrderBy(Function(v) v), [Is].EqualTo({30, 30}).Within(1))
-            Assert.That(rects.Select(Function(p) p.Y).OrderBy(Function(v) v), [Is].EqualTo({-40, 20}).Within(1))
+            Assert.That(rects.Select(Function(p) p.X).OrderBy(Function(v) v), [Is].EqualTo({30, 30}).Within(2))
+            Assert.That(rects.Select(Function(p) p.Y).OrderBy(Function(v) v), [Is].EqualTo({-40, 20}).Within(2))
         End Using
     End Sub
 

@@ -39,6 +39,7 @@ Partial Class fmLTYPE
         '
         'CB4
         '
+        Me.CB4.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.CB4.Items.AddRange(New Object() {"実線", "短破線", "点線", "短1点鎖線", "短2点鎖線", "長破線", "長1点鎖線", "長2点鎖線"})
         Me.CB4.Location = New System.Drawing.Point(111, 22)
         Me.CB4.Name = "CB4"

@@ -58,6 +58,7 @@ Partial Class fmPrint
         Me.CB1.Name = "CB1"
         Me.CB1.Size = New System.Drawing.Size(120, 20)
         Me.CB1.TabIndex = 2
+        Me.CB1.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.CB1.Items.AddRange(New Object() {"B5", "A4", "B4", "A3", "A2"})
         '
         'Label2

@@ -100,6 +100,7 @@ Partial Class fmProp1
         Me.CB4.Name = "CB4"
         Me.CB4.Size = New System.Drawing.Size(120, 20)
         Me.CB4.TabIndex = 6
+        Me.CB4.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.CB4.Items.AddRange(New Object() {"実線", "短破線", "点線", "短1点鎖線", "短2点鎖線", "長破線", "長1点鎖線", "長2点鎖線"})
         '
         'CkNuri
