@@ -449,7 +449,7 @@ Partial Class coMain
         '
         'OFD1
         '
-        Me.OFD1.Filter = "Image Files(*.BMP;*.JPG;*.TIF)|*.BMP;*.JPG;*.TIF"
+        Me.OFD1.Filter = "Image Files(*.BMP;*.JPG;*.TIF)|*.BMP;*.JPG;*.TIF;*.bmp;*.jpg;*.tif"
         Me.OFD1.Title = "画像データの読み込み"
         '
         'Pic
