@@ -98,7 +98,7 @@ Partial Public Class coMain
 	''' Draws DATA as DRAW_ENTITY does on screen, without selection marks, into a picture of a
 	''' page PW by PH mm at 200 dots an inch, with the sheet's centre at the page's centre; the
 	''' picture then fills the page. (A picture, because Mono's printer pages do not scale text
-	''' as they scale lines, nor its previews images by their dots an inch.)
+	''' as they scale lines.)
 	''' </summary>
 	Friend Function DRAW_PRINT(ByVal g As Graphics, ByVal DATA() As CsMain_DATA.ENT, ByVal PW As Single, ByVal PH As Single) As Boolean
 		If DATA Is Nothing Then Return False

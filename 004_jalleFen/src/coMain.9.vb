@@ -374,8 +374,8 @@ Partial Public Class coMain
                     P_X = CSng(P_X + offsetX)
                     P_Y = CSng(P_Y - offsetY)
             End Select
-            ' The caller's transform (a print preview page has one) is kept and put back after.
-            Dim GS As Drawing2D.GraphicsState = g.Save()
+            ' Any transform the caller set on g is discarded here and is not restored afterwards.
+            g.ResetTransform()
             ' GDI+ prepends these calls, so each point is first scaled about the anchor and then
             ' rotated about it. The text is stretched along its own baseline before it is turned.
             ' The anchor is the point before the JUST offsets.
@@ -388,7 +388,7 @@ Partial Public Class coMain
             g.ScaleTransform(CSng(HABA), 1)
             g.TranslateTransform(-m_dx(baseX), -m_dy(baseY))
             g.DrawString(STXT, textFont, GET_FILL_COLOR(CL1, CL2, CL3), m_dx(P_X), m_dy(P_Y), drawFormat)
-            g.Restore(GS)
+            g.ResetTransform()
             textFont.Dispose()
             Return True
         Catch ex As Exception
