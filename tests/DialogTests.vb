@@ -1,11 +1,5 @@
 <TestFixture>
 Public Class DialogTests
-    Private Shared Function Shapes(ByVal c As coMain) As List(Of coMain.ENTITY)
-        Dim l As List(Of coMain.ENTITY) = Nothing
-        c.GET_ENTITY(l)
-        Return l
-    End Function
-
     <Test>
     Public Sub PropertiesOfOneShapeChangeOnOkOnly()
         Using f = Start(Of GET_ENT.Form1)()

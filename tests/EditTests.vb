@@ -1,11 +1,5 @@
 <TestFixture>
 Public Class EditTests
-    Private Shared Function Shapes(ByVal c As coMain) As List(Of coMain.ENTITY)
-        Dim l As List(Of coMain.ENTITY) = Nothing
-        c.GET_ENTITY(l)
-        Return If(l, New List(Of coMain.ENTITY))
-    End Function
-
     Private Shared Function Selected(ByVal c As coMain) As List(Of coMain.ENTITY)
         Dim l As List(Of coMain.ENTITY) = Nothing
         c.GET_SEL_ENTITY(l)
@@ -125,7 +119,7 @@ Public Class EditTests
     End Sub
 
     Private Shared Sub Key(ByVal c As Control, ByVal k As Keys)
-        GetType(Control).GetMethod("OnPreviewKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {New PreviewKeyDownEventArgs(k)})
+        Raise(c, "OnPreviewKeyDown", New PreviewKeyDownEventArgs(k))
     End Sub
 
     <Test>

@@ -78,10 +78,17 @@ Module UI
     End Function
 
     ''' <summary>
+    ''' Raises an event of a control through its own On... method, as the user's input does.
+    ''' </summary>
+    Sub Raise(ByVal c As Control, ByVal onMethod As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(onMethod, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
+    End Sub
+
+    ''' <summary>
     ''' Sends a mouse event (Down, Move, Up) to a control, as the user's mouse does.
     ''' </summary>
     Sub Mouse(ByVal c As Control, ByVal what As String, ByVal p As Point, Optional ByVal b As MouseButtons = MouseButtons.Left, Optional ByVal clicks As Integer = 1)
-        GetType(Control).GetMethod("OnMouse" & what, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New MouseEventArgs(b, clicks, p.X, p.Y, 0)})
+        Raise(c, "OnMouse" & what, New MouseEventArgs(b, clicks, p.X, p.Y, 0))
     End Sub
 
     ''' <summary>
@@ -98,5 +105,14 @@ Module UI
     Function At(ByVal c As coMain, ByVal x As Single, ByVal y As Single) As Point
         Dim f As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
         Return New Point(CInt(GetType(coMain).GetMethod("m_dx", f).Invoke(c, {x})), CInt(GetType(coMain).GetMethod("m_dy", f).Invoke(c, {y})))
+    End Function
+
+    ''' <summary>
+    ''' The shapes on c's sheet, as a host program reads them.
+    ''' </summary>
+    Function Shapes(ByVal c As coMain) As List(Of coMain.ENTITY)
+        Dim l As List(Of coMain.ENTITY) = Nothing
+        c.GET_ENTITY(l)
+        Return If(l, New List(Of coMain.ENTITY))
     End Function
 End Module

@@ -17,7 +17,7 @@ Public Class fmEDIT_SET
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' Each box is checked in turn; the first bad one gets the message and the focus.
         For Each T As TextBox In New TextBox() {TX1, TX2, TX3}
-            If Trim(T.Text) = "" OrElse IsNumeric(T.Text) = False Then
+            If IsNumeric(T.Text) = False Then
                 MsgBox("入力した値が不正です。", MsgBoxStyle.Critical, G_PROG_TITLE)
                 T.Focus()
                 Exit Sub
