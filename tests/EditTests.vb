@@ -88,10 +88,7 @@ Public Class EditTests
         End Using
         Using f = Start(Of COMMAND.Form1)()
             Dim c = f.CoMain1
-            Answer(Of Form)(Sub(d)
-                                d.Controls.OfType(Of ComboBox)().Single(Function(x) x.Text = "").Text = file
-                                d.Controls.OfType(Of Button)().Single(Function(x) x.Text = "Open").PerformClick()
-                            End Sub, "DialogForm")
+            OpenFile(file)
             Steps(c, Sub() f.Button9.PerformClick(), Sub() Click(c.Pic, At(c, -40, 20)), Sub() Click(c.Pic, At(c, 40, -20)))
             Dim i = Shapes(c).Single()
             Assert.That({i.TYPE, i.iBmp.Width}, [Is].EqualTo({7, 40}))

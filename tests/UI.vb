@@ -16,21 +16,62 @@ Module UI
     End Function
 
     ''' <summary>
-    ''' Runs act on the next window of type T once it is shown; a modal window is answered from
-    ''' inside its own message loop.
+    ''' Runs act on the next window of type T once it is shown and ready says it can be answered; a modal
+    ''' window is answered from inside its own message loop. If the answer fails, or the window is not
+    ''' ready within 10 s, the window is closed and the exception ends that loop, and so reaches the test.
     ''' </summary>
-    Sub Answer(Of T As Form)(ByVal act As Action(Of T), Optional ByVal typeName As String = Nothing)
+    Sub Answer(Of T As Form)(ByVal act As Action(Of T), Optional ByVal typeName As String = Nothing, Optional ByVal ready As Func(Of T, Boolean) = Nothing)
         Dim tm As New Timer With {.Interval = 30}
+        Dim waited As Stopwatch = Stopwatch.StartNew()
         AddHandler tm.Tick, Sub()
                                 For Each f As Form In Application.OpenForms
                                     If TypeOf f Is T AndAlso f.Visible AndAlso (typeName Is Nothing OrElse f.GetType().Name = typeName) Then
-                                        tm.Stop()
-                                        act(CType(f, T))
+                                        Try
+                                            If ready IsNot Nothing AndAlso Not ready(CType(f, T)) Then
+                                                If waited.ElapsedMilliseconds < 10000 Then Return
+                                                Throw New TimeoutException(f.Text & " was not ready to be answered")
+                                            End If
+                                            tm.Stop()
+                                            act(CType(f, T))
+                                        Catch
+                                            tm.Stop()
+                                            f.Close()
+                                            Throw
+                                        End Try
                                         Exit For
                                     End If
                                 Next
                             End Sub
         tm.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next file dialog with path, typed into its name box, and Open. Mono's dialog draws the
+    ''' pictures of its folder from another thread, which holds a lock while it waits for this one, and
+    ''' closing the dialog takes that lock: the dialog is answered once its folder is listed and the lock
+    ''' is free, and the lock is held until the dialog is answered or closed.
+    ''' </summary>
+    Sub OpenFile(ByVal path As String)
+        Dim f As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+        Dim gate As Object = Nothing
+        Answer(Of Form)(Sub(d)
+                            Try
+                                d.Controls.OfType(Of ComboBox)().Single(Function(x) x.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+                                d.Controls.OfType(Of Button)().Single(Function(x) x.Text = "Open").PerformClick()
+                            Catch
+                                d.Close()
+                                Throw
+                            Finally
+                                Threading.Monitor.Exit(gate)
+                            End Try
+                        End Sub, "DialogForm",
+                        Function(d)
+                            Dim view As Control = d.Controls.OfType(Of ListView)().Single()
+                            Dim maker As Object = view.GetType().GetField("thumbCreator", f).GetValue(view)
+                            If maker Is Nothing Then Return False
+                            gate = maker.GetType().GetField("lockobject", f).GetValue(maker)
+                            Return Threading.Monitor.TryEnter(gate)
+                        End Function)
     End Sub
 
     ''' <summary>
