@@ -5,6 +5,15 @@ Imports System.Reflection
 ''' coMain's canvas and answers the modal windows that a press opens.
 ''' </summary>
 Module UI
+    Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+
+    ''' <summary>
+    ''' The value of a private field of o, where a window keeps what a user sees but no member gives.
+    ''' </summary>
+    Private Function Field(ByVal o As Object, ByVal name As String) As Object
+        Return o.GetType().GetField(name, Hidden).GetValue(o)
+    End Function
+
     ''' <summary>
     ''' Shows a new form of the program and lets it load.
     ''' </summary>
@@ -52,7 +61,6 @@ Module UI
     ''' is free, and the lock is held until the dialog is answered or closed.
     ''' </summary>
     Sub OpenFile(ByVal path As String)
-        Dim f As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
         Dim gate As Object = Nothing
         Answer(Of Form)(Sub(d)
                             Try
@@ -67,9 +75,9 @@ Module UI
                         End Sub, "DialogForm",
                         Function(d)
                             Dim view As Control = d.Controls.OfType(Of ListView)().Single()
-                            Dim maker As Object = view.GetType().GetField("thumbCreator", f).GetValue(view)
+                            Dim maker As Object = Field(view, "thumbCreator")
                             If maker Is Nothing Then Return False
-                            gate = maker.GetType().GetField("lockobject", f).GetValue(maker)
+                            gate = Field(maker, "lockobject")
                             Return Threading.Monitor.TryEnter(gate)
                         End Function)
     End Sub
@@ -80,7 +88,7 @@ Module UI
     Function CloseMessage() As Func(Of String)
         Dim text As String = Nothing
         Answer(Of Form)(Sub(f)
-                            text = CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+                            text = CStr(Field(f, "msgbox_text"))
                             f.Close()
                         End Sub, "MessageBoxForm")
         Return Function() text
@@ -92,17 +100,16 @@ Module UI
     ''' </summary>
     Sub Steps(ByVal c As coMain, ByVal run As Action, ByVal ParamArray acts() As Action)
         Dim i As Integer = 0
-        Dim op As FieldInfo = GetType(coMain).GetField("OP_GET", BindingFlags.NonPublic Or BindingFlags.Instance)
         Dim tm As New Timer With {.Interval = 20}
         AddHandler tm.Tick, Sub()
                                 If i >= acts.Length Then tm.Stop() : Return
-                                If CInt(op.GetValue(c)) <> -1 Then Return
+                                If CInt(Field(c, "OP_GET")) <> -1 Then Return
                                 i += 1
                                 acts(i - 1)()
                             End Sub
         tm.Start()
         run()
-        WaitFor(Function() i >= acts.Length AndAlso CInt(op.GetValue(c)) <> -1 AndAlso Not c.Timer1.Enabled)
+        WaitFor(Function() i >= acts.Length AndAlso CInt(Field(c, "OP_GET")) <> -1 AndAlso Not c.Timer1.Enabled)
     End Sub
 
     ''' <summary>
@@ -122,7 +129,7 @@ Module UI
     ''' Raises an event of a control through its own On... method, as the user's input does.
     ''' </summary>
     Sub Raise(ByVal c As Control, ByVal onMethod As String, ByVal e As EventArgs)
-        GetType(Control).GetMethod(onMethod, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
+        GetType(Control).GetMethod(onMethod, Hidden).Invoke(c, {e})
     End Sub
 
     ''' <summary>
@@ -144,8 +151,7 @@ Module UI
     ''' The canvas pixel where coMain shows the sheet point (x, y) in mm.
     ''' </summary>
     Function At(ByVal c As coMain, ByVal x As Single, ByVal y As Single) As Point
-        Dim f As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-        Return New Point(CInt(GetType(coMain).GetMethod("m_dx", f).Invoke(c, {x})), CInt(GetType(coMain).GetMethod("m_dy", f).Invoke(c, {y})))
+        Return New Point(CInt(GetType(coMain).GetMethod("m_dx", Hidden).Invoke(c, {x})), CInt(GetType(coMain).GetMethod("m_dy", Hidden).Invoke(c, {y})))
     End Function
 
     ''' <summary>
