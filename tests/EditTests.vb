@@ -58,6 +58,26 @@ Public Class EditTests
             Assert.That(l.Select(Function(s) s.TYPE), [Is].EqualTo({6, 6}))
             Assert.That(l(1).F_POINT.Length, [Is].GreaterThanOrEqualTo(3))
             Assert.That(l(1).F_POINT.Last().Y, [Is].EqualTo(-30).Within(1))
+
+            ' The stroke shows in red while it is drawn, also after the moves that add its points.
+            f.Button8.PerformClick()
+            Mouse(c.Pic, "Down", At(c, -40, -50))
+            Mouse(c.Pic, "Move", At(c, 0, -45))
+            Mouse(c.Pic, "Move", At(c, 40, -40))
+            Using shot As New Bitmap(c.Pic.Width, c.Pic.Height)
+                Using g = Graphics.FromImage(shot)
+                    g.CopyFromScreen(c.Pic.PointToScreen(Point.Empty), Point.Empty, shot.Size)
+                End Using
+                Dim p = At(c, 20, -42.5F)
+                Assert.That(Enumerable.Range(-3, 7).Any(Function(d) shot.GetPixel(p.X, p.Y + d).ToArgb() = Color.Red.ToArgb()))
+            End Using
+            Mouse(c.Pic, "Up", At(c, 40, -40))
+            Click(c.Pic, At(c, 0, 0), MouseButtons.Right)
+
+            ' A host's stroke of a single point can be selected and drawn.
+            c.putFREE_LINE({New PointF(0, -70)}, 0, 0, 0, 0, 0)
+            Drag(c.Pic, At(c, -10, -60), At(c, 10, -80))
+            Assert.That(Selected(c).Single().F_POINT.Length, [Is].EqualTo(1))
         End Using
     End Sub
 
@@ -112,6 +132,20 @@ Public Class EditTests
             Assert.That({i.iX, i.iY}, [Is].EqualTo({-40, 20}).Within(1))
             Assert.That(i.iW / i.iH, [Is].EqualTo(size.Width / size.Height).Within(2).Percent)
             Assert.That(If(size.Width >= size.Height, i.iW, i.iH * 2), [Is].EqualTo(80).Within(4))
+
+            ' A capture that can't be saved is reported and ends like a cancel.
+            Dim file As String = IO.Path.GetTempPath() & "\CapTEMP.bmp"
+            IO.File.Delete(file)
+            IO.Directory.CreateDirectory(file)
+            Try
+                Dim msg = CloseMessage()
+                Answer(Of fmCaps)(Sub(d) d.ToolStripButton2.PerformClick())
+                f.Button10.PerformClick()
+                Assert.That(WaitFor(Function() msg() IsNot Nothing AndAlso Not Application.OpenForms.OfType(Of fmCaps)().Any() AndAlso Not c.Timer1.Enabled))
+                Assert.That(Shapes(c).Count, [Is].EqualTo(1))
+            Finally
+                IO.Directory.Delete(file)
+            End Try
         End Using
     End Sub
 
@@ -134,6 +168,19 @@ Public Class EditTests
             Dim p1 = At(c, 30, 0)
             Assert.That(p1.X, [Is].LessThan(p0.X))
             Assert.That(p1.Y, [Is].GreaterThan(p0.Y))
+            ' At the bars' ends the view still moves the way the bar went, once.
+            c.HS1.Value = 1
+            c.VS1.Value = 1
+            Dim p2 = At(c, 30, 0)
+            c.HS1.Value = 0
+            c.VS1.Value = 0
+            Dim p3 = At(c, 30, 0)
+            Assert.That({p3.X - p2.X, p3.Y - p2.Y}, [Is].EqualTo({p0.X - p1.X, p1.Y - p0.Y}).Within(1))
+            ' A window of zero height fits its width.
+            f.Button1.PerformClick()
+            Line(f, 10, 10, 50, 10)
+            Steps(c, Sub() f.Button4.PerformClick(), Sub() Click(c.Pic, At(c, 10, 10)), Sub() Click(c.Pic, At(c, 50, 10)))
+            Assert.That(At(c, 50, 0).X - At(c, 10, 0).X, [Is].EqualTo(c.Pic.Width).Within(3).Percent)
         End Using
     End Sub
 
@@ -141,6 +188,8 @@ Public Class EditTests
     Public Sub SelectDeselectAndDelete()
         Using f = Start(Of COMMAND.Form1)()
             Dim c = f.CoMain1
+            Dim ids() As Integer = Nothing
+            Assert.That(c.GET_SELECT_ID(ids), [Is].EqualTo(0))
             For y = 30 To -30 Step -20
                 Line(f, -40, y, 40, y)
             Next

@@ -22,11 +22,14 @@ Public Class LockEntityTests
         Using f = Start(Of LockEntity.Form1)()
             Dim before = Shapes(f.CoMain1).Count
             f.kk1.Text = "abc"
+            Dim msg = CloseMessage()
             f.Button5.PerformClick()
+            Assert.That(msg(), [Is].EqualTo("入力した金額が不正です。"))
             Assert.That(TextAt(f, -15, 95), [Is].EqualTo("地下鉄 梅田～難波"))
             Assert.That(TextAt(f, 83, 95), [Is].EqualTo("abc"))
             Assert.That(TextAt(f, 83, 45), [Is].EqualTo("20000"))
             Assert.That(TextAt(f, 83, -40), [Is].EqualTo((14500 + 620 + 4000 + 14000 + 20000).ToString("c")))
+            CloseMessage()
             f.Button5.PerformClick()
             Assert.That(Shapes(f.CoMain1).Count, [Is].EqualTo(before + 6 + 6 + 1))
         End Using

@@ -203,11 +203,12 @@ Public Class Form1
         Else
             kID(0) = CoMain1.putTEXT(83, 95, kk1.Text, 5, "ＭＳ ゴシック", 0, 0, 0, 6, 1, 0)
             ' Text that CInt cannot convert, or that overflows Integer, adds nothing to the total,
-            ' although it is still drawn on the sheet.
+            ' although it is still drawn on the sheet, and a message says so.
             Try
                 goukei = goukei + CInt(kk1.Text)
             Catch ex As Exception
                 goukei = goukei + 0
+                MsgBox("入力した金額が不正です。", MsgBoxStyle.Critical)
             End Try
         End If
 
@@ -219,6 +220,7 @@ Public Class Form1
                 goukei = goukei + CInt(kk2.Text)
             Catch ex As Exception
                 goukei = goukei + 0
+                MsgBox("入力した金額が不正です。", MsgBoxStyle.Critical)
             End Try
         End If
 
@@ -230,6 +232,7 @@ Public Class Form1
                 goukei = goukei + CInt(kk3.Text)
             Catch ex As Exception
                 goukei = goukei + 0
+                MsgBox("入力した金額が不正です。", MsgBoxStyle.Critical)
             End Try
         End If
 
@@ -241,6 +244,7 @@ Public Class Form1
                 goukei = goukei + CInt(kk4.Text)
             Catch ex As Exception
                 goukei = goukei + 0
+                MsgBox("入力した金額が不正です。", MsgBoxStyle.Critical)
             End Try
         End If
 
@@ -253,6 +257,7 @@ Public Class Form1
                 goukei = goukei + CInt(kk5.Text)
             Catch ex As Exception
                 goukei = goukei + 0
+                MsgBox("入力した金額が不正です。", MsgBoxStyle.Critical)
             End Try
         End If
 
@@ -264,6 +269,7 @@ Public Class Form1
                 goukei = goukei + CInt(kk6.Text)
             Catch ex As Exception
                 goukei = goukei + 0
+                MsgBox("入力した金額が不正です。", MsgBoxStyle.Critical)
             End Try
         End If
 
@@ -275,6 +281,7 @@ Public Class Form1
                 goukei = goukei + CInt(kk7.Text)
             Catch ex As Exception
                 goukei = goukei + 0
+                MsgBox("入力した金額が不正です。", MsgBoxStyle.Critical)
             End Try
         End If
 
@@ -286,6 +293,7 @@ Public Class Form1
                 goukei = goukei + CInt(kk8.Text)
             Catch ex As Exception
                 goukei = goukei + 0
+                MsgBox("入力した金額が不正です。", MsgBoxStyle.Critical)
             End Try
         End If
         ' "c" formats with the current culture's currency. The designer's default amounts sum to
@@ -298,10 +306,10 @@ Public Class Form1
 
     Private Sub k8_KeyPress(sender As Object, e As KeyPressEventArgs) Handles kk1.KeyPress
         Dim I As Integer = Asc(e.KeyChar)
-        ' Only characters "0" through ":", Backspace and Enter get through; any other keystroke is
+        ' Only the digits "0" through "9", Backspace and Enter get through; any other keystroke is
         ' swallowed. Pasted text never raises KeyPress, so the total must still cope with
         ' non-numeric text.
-        If (I < Asc("0") Or I > Asc(":")) Then
+        If (I < Asc("0") Or I > Asc("9")) Then
             If I <> Asc(vbBack) Then
                 If I <> Asc(vbCr) Then
                     e.Handled = True
@@ -312,7 +320,7 @@ Public Class Form1
 
     Private Sub k7_KeyPress(sender As Object, e As KeyPressEventArgs) Handles kk2.KeyPress
         Dim I As Integer = Asc(e.KeyChar)
-        If (I < Asc("0") Or I > Asc(":")) Then
+        If (I < Asc("0") Or I > Asc("9")) Then
             If I <> Asc(vbBack) Then
                 If I <> Asc(vbCr) Then
                     e.Handled = True
@@ -323,7 +331,7 @@ Public Class Form1
 
     Private Sub k6_KeyPress(sender As Object, e As KeyPressEventArgs) Handles kk3.KeyPress
         Dim I As Integer = Asc(e.KeyChar)
-        If (I < Asc("0") Or I > Asc(":")) Then
+        If (I < Asc("0") Or I > Asc("9")) Then
             If I <> Asc(vbBack) Then
                 If I <> Asc(vbCr) Then
                     e.Handled = True
@@ -334,7 +342,7 @@ Public Class Form1
 
     Private Sub k5_KeyPress(sender As Object, e As KeyPressEventArgs) Handles kk4.KeyPress
         Dim I As Integer = Asc(e.KeyChar)
-        If (I < Asc("0") Or I > Asc(":")) Then
+        If (I < Asc("0") Or I > Asc("9")) Then
             If I <> Asc(vbBack) Then
                 If I <> Asc(vbCr) Then
                     e.Handled = True
@@ -345,7 +353,7 @@ Public Class Form1
 
     Private Sub k4_KeyPress(sender As Object, e As KeyPressEventArgs) Handles kk5.KeyPress
         Dim I As Integer = Asc(e.KeyChar)
-        If (I < Asc("0") Or I > Asc(":")) Then
+        If (I < Asc("0") Or I > Asc("9")) Then
             If I <> Asc(vbBack) Then
                 If I <> Asc(vbCr) Then
                     e.Handled = True
@@ -356,7 +364,7 @@ Public Class Form1
 
     Private Sub k3_KeyPress(sender As Object, e As KeyPressEventArgs) Handles kk6.KeyPress
         Dim I As Integer = Asc(e.KeyChar)
-        If (I < Asc("0") Or I > Asc(":")) Then
+        If (I < Asc("0") Or I > Asc("9")) Then
             If I <> Asc(vbBack) Then
                 If I <> Asc(vbCr) Then
                     e.Handled = True
@@ -367,7 +375,7 @@ Public Class Form1
 
     Private Sub k2_KeyPress(sender As Object, e As KeyPressEventArgs) Handles kk7.KeyPress
         Dim I As Integer = Asc(e.KeyChar)
-        If (I < Asc("0") Or I > Asc(":")) Then
+        If (I < Asc("0") Or I > Asc("9")) Then
             If I <> Asc(vbBack) Then
                 If I <> Asc(vbCr) Then
                     e.Handled = True
@@ -378,7 +386,7 @@ Public Class Form1
 
     Private Sub k1_KeyPress(sender As Object, e As KeyPressEventArgs) Handles kk8.KeyPress
         Dim I As Integer = Asc(e.KeyChar)
-        If (I < Asc("0") Or I > Asc(":")) Then
+        If (I < Asc("0") Or I > Asc("9")) Then
             If I <> Asc(vbBack) Then
                 If I <> Asc(vbCr) Then
                     e.Handled = True

@@ -12,7 +12,7 @@ Public Class CsMessage
     ''' </summary>
     <StructLayout(LayoutKind.Sequential)>
     Public Structure COPYDATASTRUCT
-        Public dwData As Integer
+        Public dwData As IntPtr
         Public cbData As Integer
         Public lpData As String
     End Structure
@@ -48,7 +48,7 @@ Public Class CsMessage
 
         GP = System.Text.Encoding.Default.GetBytes(MSG).Length
         Dim COPY_DATA As New COPYDATASTRUCT
-        COPY_DATA.dwData = 0
+        COPY_DATA.dwData = IntPtr.Zero
         COPY_DATA.lpData = MSG
         ' cbData is the byte count in the system default code page plus one for the terminating
         ' null, so "abc" gives 4.

@@ -607,17 +607,19 @@ Partial Public Class coMain
         Dim SX1, SX2, SY1, SY2 As Single
         Dim EX1, EX2, EY1, EY2 As Single
 
-        If PX1 > PX2 And PY2 > PY1 Then 'SX1->PX1
+        ' Corners that share an X or a Y match the first, second or third case, so a window of zero
+        ' height or width is still sized: its scale then comes from its other side.
+        If PX1 >= PX2 And PY2 >= PY1 Then 'SX1->PX1
             SX1 = PX1 : SY1 = PY2 : EX1 = PX2 : EY1 = PY2
             SX2 = PX2 : SY2 = PY1 : EX2 = PX1 : EY2 = PY1
         End If
 
-        If PX1 < PX2 And PY2 > PY1 Then
+        If PX1 < PX2 And PY2 >= PY1 Then
             SX1 = PX2 : SY1 = PY2 : EX1 = PX1 : EY1 = PY2
             SX2 = PX1 : SY2 = PY1 : EX2 = PX2 : EY2 = PY1
         End If
 
-        If PX1 > PX2 And PY2 < PY1 Then
+        If PX1 >= PX2 And PY2 < PY1 Then
             SX1 = PX1 : SY1 = PY1 : EX1 = PX2 : EY1 = PY1
             SX2 = PX2 : SY2 = PY2 : EX2 = PX1 : EY2 = PY2
         End If

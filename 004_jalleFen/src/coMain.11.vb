@@ -42,6 +42,7 @@ Partial Public Class coMain
             strFILE_NM = Tmp_PASS & "\CapTEMP.bmp"
             ' Reads the bitmap the capture form left in the temp folder; a Bitmap made from a file
             ' keeps that file open until it is disposed.
+            If BufBmp IsNot Nothing Then BufBmp.Dispose()
             BufBmp = New Bitmap(strFILE_NM)
 
             ' Orientation and aspect ratio of the capture; the ratio is always at most 1. Example:
@@ -141,21 +142,21 @@ Partial Public Class coMain
                 End If
             End If
 
-            ' Sorts the two corners so sp1 holds the larger x and y and sp2 the smaller; the image
-            ' is then placed at the smaller x and the larger y.
-            If P1 > P3 And P2 > P4 Then
+            ' Sorts the two corners so sp1 holds the larger x and y and sp2 the smaller, also when
+            ' they share an x or a y; the image is then placed at the smaller x and the larger y.
+            If P1 >= P3 And P2 >= P4 Then
                 sp1x = P1
                 sp1y = P2
                 sp2x = P3
                 sp2y = P4
             End If
-            If P1 < P3 And P2 > P4 Then
+            If P1 < P3 And P2 >= P4 Then
                 sp1x = P3
                 sp1y = P2
                 sp2x = P1
                 sp2y = P4
             End If
-            If P1 > P3 And P2 < P4 Then
+            If P1 >= P3 And P2 < P4 Then
                 sp1x = P1
                 sp1y = P4
                 sp2x = P3
@@ -237,6 +238,7 @@ Partial Public Class coMain
         If G_CAP_B = True Then
 
             strFILE_NM = Tmp_PASS & "\CapTEMP.bmp"
+            If BufBmp IsNot Nothing Then BufBmp.Dispose()
             BufBmp = New Bitmap(strFILE_NM)
 
             If BufBmp.Width >= BufBmp.Height Then
@@ -328,19 +330,19 @@ Partial Public Class coMain
                 End If
             End If
 
-            If P1 > P3 And P2 > P4 Then
+            If P1 >= P3 And P2 >= P4 Then
                 sp1x = P1
                 sp1y = P2
                 sp2x = P3
                 sp2y = P4
             End If
-            If P1 < P3 And P2 > P4 Then
+            If P1 < P3 And P2 >= P4 Then
                 sp1x = P3
                 sp1y = P2
                 sp2x = P1
                 sp2y = P4
             End If
-            If P1 > P3 And P2 < P4 Then
+            If P1 >= P3 And P2 < P4 Then
                 sp1x = P1
                 sp1y = P4
                 sp2x = P3
@@ -473,12 +475,9 @@ Partial Public Class coMain
                     If .DEL_FLG = False Then
 
                         ReDim Preserve S_ENT2(s2ent_n)
-                        ' Type 6 entries are not copied whole; only the fields set below and in
-                        ' Case 6 are filled, so any other field of the moved shape keeps its
-                        ' default value.
-                        If .TYPE <> 6 Then
-                            S_ENT2(s2ent_n) = ENT_DATA(i)
-                        End If
+                        ' Every entry is copied whole, so the moved shape keeps its sort order,
+                        ' lock and other fields; Case 6 below gives it its own point array.
+                        S_ENT2(s2ent_n) = ENT_DATA(i)
                         S_ENT2(s2ent_n).TYPE = .TYPE                'TYPE
                         ' INDEX_ID2 keeps the original's id; SET_UNDO below receives it to link
                         ' the new entry to the one it replaced.

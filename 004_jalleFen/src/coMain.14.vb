@@ -274,12 +274,11 @@ LEND1:
 
                             FREE_LINE_P(FREE_LINE_CT).X = WX
                             FREE_LINE_P(FREE_LINE_CT).Y = WY
-                        Else
-                            ' The stroke is drawn only once FREE_LINE_CT exceeds 1. On the move
-                            ' that adds a point, nothing is drawn here.
-                            If FREE_LINE_CT > 1 Then
-                                DRAW_FREE_LINE(GPH, FREE_LINE_P, 255, 0, 0, 0.0#, 0)
-                            End If
+                        End If
+                        ' The stroke is drawn once FREE_LINE_CT exceeds 1, on the move that adds
+                        ' a point as on any other.
+                        If FREE_LINE_CT > 1 Then
+                            DRAW_FREE_LINE(GPH, FREE_LINE_P, 255, 0, 0, 0.0#, 0)
                         End If
                     Else
                         If FREE_LINE_CT > 1 Then
@@ -972,9 +971,9 @@ LEND1:
 
         End Select
 
+EEND:
         GPH.Dispose()
 
-EEND:
 
 
     End Sub

@@ -194,8 +194,9 @@ Partial Public Class coMain
         COM_SERCH_OFF()
         COM_ID = COM_NO.FREE_LINE
         TBP8.Checked = True
-        ' The pencil cursor is built from an embedded resource.
-        Pic.Cursor = New Cursor(New System.IO.MemoryStream(My.Resources.enpitu2))
+        ' The pencil cursor is built once from an embedded resource and reused.
+        If PEN_CUR Is Nothing Then PEN_CUR = New Cursor(New System.IO.MemoryStream(My.Resources.enpitu2))
+        Pic.Cursor = PEN_CUR
         S_LABEL2.Text = COM_MS20
 
     End Sub
@@ -219,6 +220,7 @@ Partial Public Class coMain
             MEM_RECT.Height = CInt(dotTomm(CInt(TEXTSIZE.Height)))
             Pic.Cursor = Cursors.Default
             GS.Dispose()
+            F_CONT.Dispose()
         Else
             COM_ID = COM_NO.SECH
         End If
@@ -240,8 +242,9 @@ Partial Public Class coMain
             End If
             Exit Sub
         End If
-        ' The file is loaded into BufBmp, which holds it for putIMG and keeps it until the next
-        ' import replaces it.
+        ' The file is loaded into BufBmp, which holds it for putIMG. A picture left there by a
+        ' cancelled import is freed first.
+        If BufBmp IsNot Nothing Then BufBmp.Dispose()
         BufBmp = New Bitmap(OFD1.FileName)
         ' For a square or landscape image IMG_HIRITU is height/width, which is at most 1, and the
         ' dragged width sets the size. For a portrait image it is width/height, and the dragged
@@ -320,19 +323,20 @@ Partial Public Class coMain
         End If
 
         '左下座標を求める
-        If AX1 > AX2 And AY1 > AY2 Then
+        ' Corners that share an x or a y match the first, second or third case.
+        If AX1 >= AX2 And AY1 >= AY2 Then
             bx1 = AX1
             bx2 = AX2
             by1 = AY1
             by2 = AY2
         End If
-        If AX1 < AX2 And AY1 > AY2 Then
+        If AX1 < AX2 And AY1 >= AY2 Then
             bx1 = AX2
             bx2 = AX1
             by1 = AY1
             by2 = AY2
         End If
-        If AX1 > AX2 And AY1 < AY2 Then
+        If AX1 >= AX2 And AY1 < AY2 Then
             bx1 = AX1
             bx2 = AX2
             by1 = AY2
@@ -462,6 +466,7 @@ Partial Public Class coMain
         prv.Width = Me.Width
         prv.Height = Me.Height
         prv.ShowDialog()
+        prv.Dispose()
 
     End Sub
 
@@ -470,11 +475,14 @@ Partial Public Class coMain
         ' When G_SC_MODE is set, scroll changes do not pan.
         If G_SC_MODE = False Then
             ' The value is put back to 45 at either end so the bar can always move both ways.
-            ' Setting Value here raises ValueChanged again before the comparison below runs.
+            ' Setting Value here raises ValueChanged again before the comparison below runs, so
+            ' the last value seen is moved by the same step and that call pans the way the bar went.
             If VS1.Value = 0 Then
+                VS_VALUE += 45
                 VS1.Value = 45
             End If
             If VS1.Value = 91 Then
+                VS_VALUE -= 46
                 VS1.Value = 45
             End If
 
@@ -492,11 +500,14 @@ Partial Public Class coMain
 
     Private Sub HS1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HS1.ValueChanged
         If G_SC_MODE = False Then
+            ' As with VS1, the last value seen moves with the bar's jump back to 45.
             If HS1.Value = 0 Then
+                HS_VALUE += 45
                 HS1.Value = 45
                 HS1.Refresh()
             End If
             If HS1.Value = 91 Then
+                HS_VALUE -= 46
                 HS1.Value = 45
                 HS1.Refresh()
             End If

@@ -47,11 +47,9 @@ Partial Public Class coMain
         End Get
         Set(ByVal value As Boolean)
             S_GRID_SHOW = value
-            ' Only turning the grid on redraws here; turning it off waits for the next redraw.
-            If S_GRID_SHOW Then
-                DrBmp()
-                Pic.Refresh()
-            End If
+            ' Turning the grid on or off redraws at once.
+            DrBmp()
+            Pic.Refresh()
         End Set
     End Property
 
@@ -154,8 +152,9 @@ Partial Public Class coMain
 
         Dim G1 As Cursor = Pic.Cursor
 
-        ' The freehand cursor is built from an embedded resource.
-        Pic.Cursor = New Cursor(New IO.MemoryStream(My.Resources.enpitu2))
+        ' The freehand cursor is built once from an embedded resource and reused.
+        If PEN_CUR Is Nothing Then PEN_CUR = New Cursor(New IO.MemoryStream(My.Resources.enpitu2))
+        Pic.Cursor = PEN_CUR
 
         S_LABEL2.Text = COM_MS20
 
@@ -190,6 +189,7 @@ Partial Public Class coMain
 
             Pic.Cursor = Cursors.Default
             G1.Dispose()
+            T_FONT.Dispose()
         Else
             COM_ID = COM_NO.SECH
         End If
@@ -203,6 +203,7 @@ Partial Public Class coMain
         COM_SERCH_OFF()
 
         If OFD1.ShowDialog = System.Windows.Forms.DialogResult.OK Then
+            If BufBmp IsNot Nothing Then BufBmp.Dispose()
             BufBmp = New Bitmap(OFD1.FileName)
 
             ' IMG_HIRITU is always short side / long side, so it lies in (0, 1]. Square pictures
@@ -312,22 +313,23 @@ Partial Public Class coMain
             Dim E_MY As Single
 
             ' After these four cases, S_MX/S_MY hold the larger X and Y and E_MX/E_MY the smaller,
-            ' whatever the drag direction. Only corners that differ in both X and Y match a case.
-            If PX1 > PX2 And PY1 > PY2 Then
+            ' whatever the drag direction. Corners that share an X or a Y match the first, second or
+            ' third case.
+            If PX1 >= PX2 And PY1 >= PY2 Then
                 S_MX = PX1
                 S_MY = PY1
                 E_MX = PX2
                 E_MY = PY2
             End If
 
-            If PX1 < PX2 And PY1 > PY2 Then
+            If PX1 < PX2 And PY1 >= PY2 Then
                 S_MX = PX2
                 S_MY = PY1
                 E_MX = PX1
                 E_MY = PY2
             End If
 
-            If PX1 > PX2 And PY1 < PY2 Then
+            If PX1 >= PX2 And PY1 < PY2 Then
                 S_MX = PX1
                 S_MY = PY2
                 E_MX = PX2
@@ -443,6 +445,7 @@ Partial Public Class coMain
         FPV.Height = Me.Height
 
         FPV.ShowDialog()
+        FPV.Dispose()
     End Sub
 
     Public Sub COMMAND_PAPER_SIZE()

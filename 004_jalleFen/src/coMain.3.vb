@@ -346,6 +346,7 @@ Partial Public Class coMain
     '要素消去
     Public Function ERACE_LockID(ByVal ID As Integer) As Boolean
         Dim i As Integer, k As Integer = -99
+        If ENT_DATA Is Nothing Then Return False
         ' Matches only a live, locked shape. The first hit ends the search, and False means no
         ' such shape exists.
         For i = 0 To ENT_DATA.Length - 1
@@ -368,6 +369,7 @@ Partial Public Class coMain
     '要素消去
     Public Function ERACE_ID(ByVal ID As Integer, ByVal UNDO_FLG As Boolean) As Boolean
         Dim i As Integer, k As Integer = -99
+        If ENT_DATA Is Nothing Then Return False
         ' Matches only a live, unlocked shape, so a locked shape's ID returns False here.
         For i = 0 To ENT_DATA.Length - 1
             With ENT_DATA(i)
@@ -396,6 +398,7 @@ Partial Public Class coMain
     '要素選択
     Public Function GET_SELECT_ID(ByRef IDs() As Integer) As Integer
         ReDim IDs(0)
+        If ENT_DATA Is Nothing Then Return 0
         Dim i As Integer
         Dim k As Integer = 0
         For i = 0 To ENT_DATA.Length - 1

@@ -452,7 +452,8 @@ Partial Public Class coMain
         End If
         Dim lc As Cursor = Pic.Cursor
         Dim mStream As New System.IO.MemoryStream(My.Resources.img)
-        Pic.Cursor = New Cursor(mStream)
+        Dim IMG_CUR As New Cursor(mStream)
+        Pic.Cursor = IMG_CUR
 
         OP_GET = -1
         Do
@@ -484,6 +485,8 @@ Partial Public Class coMain
         End Select
         Dim R As Integer = OP_GET
         Pic.Cursor = Cursors.Default
+        IMG_CUR.Dispose()
+        mStream.Dispose()
         OP_GET = -2
         Return R
     End Function
@@ -606,7 +609,8 @@ Partial Public Class coMain
         Dim lc As Cursor = Pic.Cursor
 
         Dim mStream As New System.IO.MemoryStream(My.Resources.img)
-        Pic.Cursor = New Cursor(mStream)
+        Dim IMG_CUR As New Cursor(mStream)
+        Pic.Cursor = IMG_CUR
 
         D1.X = m_dx(dpx)
         D1.Y = m_dy(dpy)
@@ -644,6 +648,8 @@ Partial Public Class coMain
         End Select
         Dim R As Integer = OP_GET
         Pic.Cursor = Cursors.Default
+        IMG_CUR.Dispose()
+        mStream.Dispose()
         OP_GET = -2
         T_MODE2 = False
         Pic.Refresh()

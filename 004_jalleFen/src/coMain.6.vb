@@ -273,9 +273,9 @@ Partial Public Class coMain
                 r.X = m_dx(.D1X) - s_w / 2
                 r.Y = m_dy(.D1Y) - s_w / 2
                 r.Width = mmTodot(.dWidth) + s_w
-                If r.Width < 0 Then Return (False)
+                If r.Width < 0 Then GoTo PEND
                 r.Height = mmTodot(.dHeight) + s_w
-                If r.Height < 0 Then Return (False)
+                If r.Height < 0 Then GoTo PEND
                 ' The four arcs go into one figure: outer upper half, inner upper half, outer
                 ' lower half, then inner lower half. Each runs from the right end of the
                 ' horizontal axis to the left end. The joins between them lie on the horizontal
@@ -290,26 +290,26 @@ Partial Public Class coMain
                 r.Width = mmTodot(.dWidth) - s_w
                 ' An outline ellipse narrower than s_w (5 dots) on screen makes this inner width
                 ' negative, and the function returns False without testing the click.
-                If r.Width < 0 Then Return (False)
+                If r.Width < 0 Then GoTo PEND
                 r.Height = mmTodot(.dHeight) - s_w
-                If r.Height < 0 Then Return (False)
+                If r.Height < 0 Then GoTo PEND
                 gPath.AddArc(r, 0, -180)
 
                 r.X = m_dx(.D1X) - s_w / 2
                 r.Y = m_dy(.D1Y) - s_w / 2
                 r.Width = mmTodot(.dWidth) + s_w
-                If r.Width < 0 Then Return (False)
+                If r.Width < 0 Then GoTo PEND
                 r.Height = mmTodot(.dHeight) + s_w
-                If r.Height < 0 Then Return (False)
+                If r.Height < 0 Then GoTo PEND
                 gPath.AddArc(r, 0, 180)
 
                 r.X = m_dx(.D1X) + s_w / 2
                 r.Y = m_dy(.D1Y) + s_w / 2
                 r.Width = mmTodot(.dWidth) - s_w
-                If r.Width < 0 Then Return (False)
+                If r.Width < 0 Then GoTo PEND
                 r.Height = mmTodot(.dHeight) - s_w
                 ' The same applies to an outline ellipse lower than s_w dots on screen.
-                If r.Height < 0 Then Return (False)
+                If r.Height < 0 Then GoTo PEND
                 gPath.AddArc(r, 0, 180)
 
                 istrue = gPath.IsVisible(m_dx(P1X), m_dy(P1Y), g)
@@ -317,6 +317,7 @@ Partial Public Class coMain
         End With
 
 
+PEND:
         gPath.Dispose()
         SERCH_ELLIPSE = istrue
 

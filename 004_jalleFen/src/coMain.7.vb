@@ -302,7 +302,9 @@ Partial Public Class coMain
 		' NC_FLG 0 fills, and the fill goes first so the outline is painted over its edge. Any
 		' other value leaves only the outline.
 		If NC_FLG = 0 Then
-			g.FillRectangle(GET_FILL_COLOR(dFll1, dFll2, dFll3), m_dx(P1X), m_dy(P1Y), mmTodot(W), mmTodot(H))
+			Using FB As Brush = GET_FILL_COLOR(dFll1, dFll2, dFll3)
+				g.FillRectangle(FB, m_dx(P1X), m_dy(P1Y), mmTodot(W), mmTodot(H))
+			End Using
 		End If
 
 		g.DrawRectangle(pp, m_dx(P1X), m_dy(P1Y), mmTodot(W), mmTodot(H))
@@ -395,7 +397,9 @@ Partial Public Class coMain
 		Dim pp As New Pen(Color.Red, ww)
 
 		If NC_FLG = 0 Then
-			g.FillRectangle(GET_FILL_COLOR(dFll1, dFll2, dFll3), m_dx(P1X), m_dy(P1Y), mmTodot(W), mmTodot(H))
+			Using FB As Brush = GET_FILL_COLOR(dFll1, dFll2, dFll3)
+				g.FillRectangle(FB, m_dx(P1X), m_dy(P1Y), mmTodot(W), mmTodot(H))
+			End Using
 		End If
 
 		g.DrawRectangle(pp, m_dx(P1X), m_dy(P1Y), mmTodot(W), mmTodot(H))
@@ -510,7 +514,9 @@ Partial Public Class coMain
 
 		If NC_FLG = 0 Then
 
-			g.FillEllipse(GET_FILL_COLOR(dFll1, dFll2, dFll3), m_dx(P1X), m_dy(P1Y), mmTodot(W), mmTodot(H))
+			Using FB As Brush = GET_FILL_COLOR(dFll1, dFll2, dFll3)
+				g.FillEllipse(FB, m_dx(P1X), m_dy(P1Y), mmTodot(W), mmTodot(H))
+			End Using
 		End If
 		g.DrawEllipse(pp, m_dx(P1X), m_dy(P1Y), mmTodot(W), mmTodot(H))
 

@@ -18,7 +18,11 @@ Partial Public Class coMain
 
         ' A nonzero NC_FLG leaves the interior unfilled; the outline is drawn after any fill so it
         ' stays on top.
-        If NC_FLG = 0 Then g.FillEllipse(GET_FILL_COLOR(dFll1, dFll2, dFll3), m_dx(P1X), m_dy(P1Y), mmTodot(W), mmTodot(H))
+        If NC_FLG = 0 Then
+            Using FB As Brush = GET_FILL_COLOR(dFll1, dFll2, dFll3)
+                g.FillEllipse(FB, m_dx(P1X), m_dy(P1Y), mmTodot(W), mmTodot(H))
+            End Using
+        End If
         g.DrawEllipse(Lpen, m_dx(P1X), m_dy(P1Y), mmTodot(W), mmTodot(H))
         Lpen.Dispose()
 
@@ -330,7 +334,8 @@ Partial Public Class coMain
             lpp(i).Y = RoundDown(m_dy(PP(i).Y), 6)
         Next i
 
-        g.DrawLines(LPen, lpp)
+        ' A single point has no line to draw (DrawLines needs two).
+        If lpp.Length > 1 Then g.DrawLines(LPen, lpp)
         LPen.Dispose()
 
         Return True
@@ -350,7 +355,7 @@ Partial Public Class coMain
             lpp(i).X = RoundDown(m_dx(PP(i).X), 6)
             lpp(i).Y = RoundDown(m_dy(PP(i).Y), 6)
         Next i
-        g.DrawLines(Lpen, lpp)
+        If lpp.Length > 1 Then g.DrawLines(Lpen, lpp)
         Lpen.Dispose()
 
         If (SEL_CHECK2() = False) Then

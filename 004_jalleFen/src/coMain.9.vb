@@ -387,9 +387,13 @@ Partial Public Class coMain
             g.TranslateTransform(m_dx(baseX), m_dy(baseY))
             g.ScaleTransform(CSng(HABA), 1)
             g.TranslateTransform(-m_dx(baseX), -m_dy(baseY))
-            g.DrawString(STXT, textFont, GET_FILL_COLOR(CL1, CL2, CL3), m_dx(P_X), m_dy(P_Y), drawFormat)
+            Using FB As Brush = GET_FILL_COLOR(CL1, CL2, CL3)
+                g.DrawString(STXT, textFont, FB, m_dx(P_X), m_dy(P_Y), drawFormat)
+            End Using
             g.ResetTransform()
             textFont.Dispose()
+            measureFormat.Dispose()
+            drawFormat.Dispose()
             Return True
         Catch ex As Exception
             Return False
@@ -472,7 +476,9 @@ Partial Public Class coMain
             ' A failed draw is ignored here, so the handle is still drawn and the call still
             ' returns True.
             Try
-                g.DrawString(STXT, textFont, GET_FILL_COLOR(255, 0, 0), m_dx(P_X), m_dy(P_Y), drawFormat)
+                Using FB As Brush = GET_FILL_COLOR(255, 0, 0)
+                    g.DrawString(STXT, textFont, FB, m_dx(P_X), m_dy(P_Y), drawFormat)
+                End Using
             Catch drawEx As Exception
             End Try
             g.ResetTransform()
@@ -489,6 +495,8 @@ Partial Public Class coMain
             End If
             g.ResetTransform()
             textFont.Dispose()
+            measureFormat.Dispose()
+            drawFormat.Dispose()
             Return True
         Catch ex As Exception
             Return False

@@ -614,6 +614,7 @@ Partial Public Class coMain
     Private T_FONT_NAME As String = "ＭＳ ゴシック"
     Private FREE_LINE_P() As PointF
     Private FREE_LINE_CT As Integer = 0
+    Private PEN_CUR As Cursor '自由線カーソル（一度だけ作る）
     Private BufBmp As Bitmap
     Private U_INDEX As Integer = 0
     Private G_BASE_ID As Integer = 0

@@ -285,9 +285,17 @@ Public Class fmCaps
             Pic1.Save(temppath & "\CapTEMP.bmp")
 
         Catch
-            ' If this second attempt also throws, the handler exits here. The flag is not set, the
-            ' form stays open at opacity 0 and the bitmaps are not disposed.
-            Pic1.Save(temppath & "\CapTEMP.bmp")
+            ' If this second attempt also throws, the bitmaps are freed, the user is told and the
+            ' form closes with the flag not set, as a cancel does.
+            Try
+                Pic1.Save(temppath & "\CapTEMP.bmp")
+            Catch ex As Exception
+                WK_Pic.Dispose()
+                Pic1.Dispose()
+                MsgBox(ex.Message, MsgBoxStyle.Critical, G_PROG_TITLE)
+                Close()
+                Exit Sub
+            End Try
         End Try
 
         Opacity = 0.6

@@ -71,7 +71,7 @@ Public Class fmTEXT_IN
             End Try
         End If
 
-        If S_TX2.Text.Trim = "" Then
+        If S_TX2.Text.Trim = "" OrElse Not IsNumeric(S_TX2.Text) Then
             MsgBox("入力した幅係数が不正です。", vbOKOnly + vbCritical, G_PROG_TITLE)
             S_TX2.Focus()
             Exit Sub
@@ -105,7 +105,7 @@ Public Class fmTEXT_IN
         MEM_SIZE = E_C                                  'サイズ
 
         Try
-            ' The width factor is only checked for being blank, so text that fails to convert
+            ' The width factor was checked above to be a number; only one too large for a Single
             ' falls back to 1.0.
             MEM_KEISUU = S_TX2.Text
         Catch ex As Exception
@@ -151,13 +151,13 @@ Public Class fmTEXT_IN
     End Sub
 
     ''' <summary>
-    ''' Only typed keys are filtered. Codes 48–58, backspace and "." pass, and pasted text is not
+    ''' Only typed keys are filtered. Digits, backspace and "." pass, and pasted text is not
     ''' checked.
     ''' </summary>
     Private Sub TX2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TX2.KeyPress
         Dim con As Integer = 0
         con = Asc(e.KeyChar)
-        If con < Asc("0") Or con > 58 Then
+        If con < Asc("0") Or con > Asc("9") Then
             If con <> Asc(vbBack) AndAlso con <> Asc(".") Then
                 e.Handled = True
             End If
@@ -167,7 +167,7 @@ Public Class fmTEXT_IN
     Private Sub S_TX2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles S_TX2.KeyPress
         Dim con As Integer = 0
         con = Asc(e.KeyChar)
-        If con < Asc("0") Or con > 58 Then
+        If con < Asc("0") Or con > Asc("9") Then
             If con <> Asc(vbBack) AndAlso con <> Asc(".") Then
                 e.Handled = True
             End If
@@ -177,7 +177,7 @@ Public Class fmTEXT_IN
     Private Sub S_TX3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles S_TX3.KeyPress
         Dim con As Integer = 0
         con = Asc(e.KeyChar)
-        If con < Asc("0") Or con > 58 Then
+        If con < Asc("0") Or con > Asc("9") Then
             If con <> Asc(vbBack) AndAlso con <> Asc(".") Then
                 e.Handled = True
             End If
