@@ -612,7 +612,7 @@ public class Form1 : Form
         Button2.TabIndex = 2;
         Button2.Text = "拡大";
         Button2.UseVisualStyleBackColor = true;
-        ((UserControl)CoMain1).BorderStyle = BorderStyle.FixedSingle;
+        CoMain1.BorderStyle = BorderStyle.FixedSingle;
         CoMain1.E_FILL = false;
         CoMain1.GRID_SHOW = false;
         CoMain1.GRID_SNAP = false;
@@ -620,14 +620,14 @@ public class Form1 : Form
         CoMain1.H_YAZI = 5f;
         CoMain1.LINE_COLOR = Color.Black;
         CoMain1.LINE_WIDTH = 0f;
-        ((Control)CoMain1).Location = new Point(5, 12);
-        ((Control)CoMain1).Name = "CoMain1";
+        CoMain1.Location = new Point(5, 12);
+        CoMain1.Name = "CoMain1";
         CoMain1.NURI_COLOR = Color.Blue;
         CoMain1.P_L_TYPE = 0;
         CoMain1.SH_YAZI = 8f;
-        ((Control)CoMain1).Size = new Size(675, 471);
+        CoMain1.Size = new Size(675, 471);
         CoMain1.SL_YAZI = 8f;
-        ((Control)CoMain1).TabIndex = 3;
+        CoMain1.TabIndex = 3;
         Button3.Location = new Point(6, 79);
         Button3.Name = "Button3";
         Button3.Size = new Size(77, 24);
