@@ -1,474 +1,37 @@
-using Microsoft.VisualBasic.CompilerServices;
 using System;
 using System.ComponentModel;
 using System.Diagnostics;
 using System.Drawing;
-using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 using jalleFen;
 
 namespace COMMAND;
 
-[DesignerGenerated]
 public class Form1 : Form
 {
     private IContainer components;
 
-    [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-    [AccessedThroughProperty("Button1")]
-    private Button _Button1;
-
-    [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-    [AccessedThroughProperty("Button2")]
-    private Button _Button2;
-
-    [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-    [AccessedThroughProperty("CoMain1")]
-    private coMain _CoMain1;
-
-    [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-    [AccessedThroughProperty("Button3")]
-    private Button _Button3;
-
-    [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-    [AccessedThroughProperty("Button4")]
-    private Button _Button4;
-
-    [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-    [AccessedThroughProperty("GroupBox1")]
-    private GroupBox _GroupBox1;
-
-    [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-    [AccessedThroughProperty("GroupBox2")]
-    private GroupBox _GroupBox2;
-
-    [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-    [AccessedThroughProperty("Button5")]
-    private Button _Button5;
-
-    [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-    [AccessedThroughProperty("Button6")]
-    private Button _Button6;
-
-    [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-    [AccessedThroughProperty("Button7")]
-    private Button _Button7;
-
-    [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-    [AccessedThroughProperty("Button8")]
-    private Button _Button8;
-
-    [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-    [AccessedThroughProperty("Button9")]
-    private Button _Button9;
-
-    [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-    [AccessedThroughProperty("Button10")]
-    private Button _Button10;
-
-    [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-    [AccessedThroughProperty("GroupBox3")]
-    private GroupBox _GroupBox3;
-
-    [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-    [AccessedThroughProperty("Button11")]
-    private Button _Button11;
-
-    [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-    [AccessedThroughProperty("Button12")]
-    private Button _Button12;
-
-    [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-    [AccessedThroughProperty("Button13")]
-    private Button _Button13;
-
-    [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-    [AccessedThroughProperty("GroupBox4")]
-    private GroupBox _GroupBox4;
-
-    [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-    [AccessedThroughProperty("Label1")]
-    private Label _Label1;
-
-    [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-    [AccessedThroughProperty("Button14")]
-    private Button _Button14;
-
-    [DebuggerBrowsable(DebuggerBrowsableState.Never)]
-    [AccessedThroughProperty("Button15")]
-    private Button _Button15;
-
-    internal virtual Button Button1
-    {
-        get => _Button1;
-        [MethodImpl(MethodImplOptions.Synchronized)]
-        set
-        {
-            EventHandler value2 = Button1_Click;
-            Button button = _Button1;
-            if (button != null)
-            {
-                button.Click -= value2;
-            }
-
-            _Button1 = value;
-            button = _Button1;
-            if (button != null)
-            {
-                button.Click += value2;
-            }
-        }
-    }
-
-    internal virtual Button Button2
-    {
-        get => _Button2;
-        [MethodImpl(MethodImplOptions.Synchronized)]
-        set
-        {
-            EventHandler value2 = Button2_Click;
-            Button button = _Button2;
-            if (button != null)
-            {
-                button.Click -= value2;
-            }
-
-            _Button2 = value;
-            button = _Button2;
-            if (button != null)
-            {
-                button.Click += value2;
-            }
-        }
-    }
-
-    internal virtual coMain CoMain1
-    {
-        get => _CoMain1;
-        [MethodImpl(MethodImplOptions.Synchronized)]
-        set => _CoMain1 = value;
-    }
-
-    internal virtual Button Button3
-    {
-        get => _Button3;
-        [MethodImpl(MethodImplOptions.Synchronized)]
-        set
-        {
-            EventHandler value2 = Button3_Click;
-            Button button = _Button3;
-            if (button != null)
-            {
-                button.Click -= value2;
-            }
-
-            _Button3 = value;
-            button = _Button3;
-            if (button != null)
-            {
-                button.Click += value2;
-            }
-        }
-    }
-
-    internal virtual Button Button4
-    {
-        get => _Button4;
-        [MethodImpl(MethodImplOptions.Synchronized)]
-        set
-        {
-            EventHandler value2 = Button4_Click;
-            Button button = _Button4;
-            if (button != null)
-            {
-                button.Click -= value2;
-            }
-
-            _Button4 = value;
-            button = _Button4;
-            if (button != null)
-            {
-                button.Click += value2;
-            }
-        }
-    }
-
-    internal virtual GroupBox GroupBox1
-    {
-        get => _GroupBox1;
-        [MethodImpl(MethodImplOptions.Synchronized)]
-        set => _GroupBox1 = value;
-    }
-
-    internal virtual GroupBox GroupBox2
-    {
-        get => _GroupBox2;
-        [MethodImpl(MethodImplOptions.Synchronized)]
-        set => _GroupBox2 = value;
-    }
-
-    internal virtual Button Button5
-    {
-        get => _Button5;
-        [MethodImpl(MethodImplOptions.Synchronized)]
-        set
-        {
-            EventHandler value2 = Button5_Click;
-            Button button = _Button5;
-            if (button != null)
-            {
-                button.Click -= value2;
-            }
-
-            _Button5 = value;
-            button = _Button5;
-            if (button != null)
-            {
-                button.Click += value2;
-            }
-        }
-    }
-
-    internal virtual Button Button6
-    {
-        get => _Button6;
-        [MethodImpl(MethodImplOptions.Synchronized)]
-        set
-        {
-            EventHandler value2 = Button6_Click;
-            Button button = _Button6;
-            if (button != null)
-            {
-                button.Click -= value2;
-            }
-
-            _Button6 = value;
-            button = _Button6;
-            if (button != null)
-            {
-                button.Click += value2;
-            }
-        }
-    }
-
-    internal virtual Button Button7
-    {
-        get => _Button7;
-        [MethodImpl(MethodImplOptions.Synchronized)]
-        set
-        {
-            EventHandler value2 = Button7_Click;
-            Button button = _Button7;
-            if (button != null)
-            {
-                button.Click -= value2;
-            }
-
-            _Button7 = value;
-            button = _Button7;
-            if (button != null)
-            {
-                button.Click += value2;
-            }
-        }
-    }
-
-    internal virtual Button Button8
-    {
-        get => _Button8;
-        [MethodImpl(MethodImplOptions.Synchronized)]
-        set
-        {
-            EventHandler value2 = Button8_Click;
-            Button button = _Button8;
-            if (button != null)
-            {
-                button.Click -= value2;
-            }
-
-            _Button8 = value;
-            button = _Button8;
-            if (button != null)
-            {
-                button.Click += value2;
-            }
-        }
-    }
-
-    internal virtual Button Button9
-    {
-        get => _Button9;
-        [MethodImpl(MethodImplOptions.Synchronized)]
-        set
-        {
-            EventHandler value2 = Button9_Click;
-            Button button = _Button9;
-            if (button != null)
-            {
-                button.Click -= value2;
-            }
-
-            _Button9 = value;
-            button = _Button9;
-            if (button != null)
-            {
-                button.Click += value2;
-            }
-        }
-    }
-
-    internal virtual Button Button10
-    {
-        get => _Button10;
-        [MethodImpl(MethodImplOptions.Synchronized)]
-        set
-        {
-            EventHandler value2 = Button10_Click;
-            Button button = _Button10;
-            if (button != null)
-            {
-                button.Click -= value2;
-            }
-
-            _Button10 = value;
-            button = _Button10;
-            if (button != null)
-            {
-                button.Click += value2;
-            }
-        }
-    }
-
-    internal virtual GroupBox GroupBox3
-    {
-        get => _GroupBox3;
-        [MethodImpl(MethodImplOptions.Synchronized)]
-        set => _GroupBox3 = value;
-    }
-
-    internal virtual Button Button11
-    {
-        get => _Button11;
-        [MethodImpl(MethodImplOptions.Synchronized)]
-        set
-        {
-            EventHandler value2 = Button11_Click;
-            Button button = _Button11;
-            if (button != null)
-            {
-                button.Click -= value2;
-            }
-
-            _Button11 = value;
-            button = _Button11;
-            if (button != null)
-            {
-                button.Click += value2;
-            }
-        }
-    }
-
-    internal virtual Button Button12
-    {
-        get => _Button12;
-        [MethodImpl(MethodImplOptions.Synchronized)]
-        set
-        {
-            EventHandler value2 = Button12_Click;
-            Button button = _Button12;
-            if (button != null)
-            {
-                button.Click -= value2;
-            }
-
-            _Button12 = value;
-            button = _Button12;
-            if (button != null)
-            {
-                button.Click += value2;
-            }
-        }
-    }
-
-    internal virtual Button Button13
-    {
-        get => _Button13;
-        [MethodImpl(MethodImplOptions.Synchronized)]
-        set
-        {
-            EventHandler value2 = Button13_Click;
-            Button button = _Button13;
-            if (button != null)
-            {
-                button.Click -= value2;
-            }
-
-            _Button13 = value;
-            button = _Button13;
-            if (button != null)
-            {
-                button.Click += value2;
-            }
-        }
-    }
-
-    internal virtual GroupBox GroupBox4
-    {
-        get => _GroupBox4;
-        [MethodImpl(MethodImplOptions.Synchronized)]
-        set => _GroupBox4 = value;
-    }
-
-    internal virtual Label Label1
-    {
-        get => _Label1;
-        [MethodImpl(MethodImplOptions.Synchronized)]
-        set => _Label1 = value;
-    }
-
-    internal virtual Button Button14
-    {
-        get => _Button14;
-        [MethodImpl(MethodImplOptions.Synchronized)]
-        set
-        {
-            EventHandler value2 = Button14_Click;
-            Button button = _Button14;
-            if (button != null)
-            {
-                button.Click -= value2;
-            }
-
-            _Button14 = value;
-            button = _Button14;
-            if (button != null)
-            {
-                button.Click += value2;
-            }
-        }
-    }
-
-    internal virtual Button Button15
-    {
-        get => _Button15;
-        [MethodImpl(MethodImplOptions.Synchronized)]
-        set
-        {
-            EventHandler value2 = Button15_Click;
-            Button button = _Button15;
-            if (button != null)
-            {
-                button.Click -= value2;
-            }
-
-            _Button15 = value;
-            button = _Button15;
-            if (button != null)
-            {
-                button.Click += value2;
-            }
-        }
-    }
+    internal Button Button1;
+    internal Button Button2;
+    internal coMain CoMain1;
+    internal Button Button3;
+    internal Button Button4;
+    internal GroupBox GroupBox1;
+    internal GroupBox GroupBox2;
+    internal Button Button5;
+    internal Button Button6;
+    internal Button Button7;
+    internal Button Button8;
+    internal Button Button9;
+    internal Button Button10;
+    internal GroupBox GroupBox3;
+    internal Button Button11;
+    internal Button Button12;
+    internal Button Button13;
+    internal GroupBox GroupBox4;
+    internal Label Label1;
+    internal Button Button14;
+    internal Button Button15;
 
     public Form1()
     {
@@ -606,12 +169,14 @@ public class Form1 : Form
         Button1.TabIndex = 1;
         Button1.Text = "全表示";
         Button1.UseVisualStyleBackColor = true;
+        Button1.Click += Button1_Click;
         Button2.Location = new Point(6, 50);
         Button2.Name = "Button2";
         Button2.Size = new Size(77, 23);
         Button2.TabIndex = 2;
         Button2.Text = "拡大";
         Button2.UseVisualStyleBackColor = true;
+        Button2.Click += Button2_Click;
         CoMain1.BorderStyle = BorderStyle.FixedSingle;
         CoMain1.E_FILL = false;
         CoMain1.GRID_SHOW = false;
@@ -634,12 +199,14 @@ public class Form1 : Form
         Button3.TabIndex = 4;
         Button3.Text = "縮小";
         Button3.UseVisualStyleBackColor = true;
+        Button3.Click += Button3_Click;
         Button4.Location = new Point(6, 109);
         Button4.Name = "Button4";
         Button4.Size = new Size(77, 25);
         Button4.TabIndex = 5;
         Button4.Text = "部分拡大";
         Button4.UseVisualStyleBackColor = true;
+        Button4.Click += Button4_Click;
         GroupBox1.Controls.Add(Button4);
         GroupBox1.Controls.Add(Button1);
         GroupBox1.Controls.Add(Button3);
@@ -668,36 +235,42 @@ public class Form1 : Form
         Button10.TabIndex = 7;
         Button10.Text = "スナップショット";
         Button10.UseVisualStyleBackColor = true;
+        Button10.Click += Button10_Click;
         Button9.Location = new Point(6, 141);
         Button9.Name = "Button9";
         Button9.Size = new Size(79, 24);
         Button9.TabIndex = 6;
         Button9.Text = "画像挿入";
         Button9.UseVisualStyleBackColor = true;
+        Button9.Click += Button9_Click;
         Button8.Location = new Point(6, 111);
         Button8.Name = "Button8";
         Button8.Size = new Size(79, 24);
         Button8.TabIndex = 5;
         Button8.Text = "自由線";
         Button8.UseVisualStyleBackColor = true;
+        Button8.Click += Button8_Click;
         Button7.Location = new Point(6, 81);
         Button7.Name = "Button7";
         Button7.Size = new Size(79, 24);
         Button7.TabIndex = 4;
         Button7.Text = "矢印";
         Button7.UseVisualStyleBackColor = true;
+        Button7.Click += Button7_Click;
         Button6.Location = new Point(6, 51);
         Button6.Name = "Button6";
         Button6.Size = new Size(79, 24);
         Button6.TabIndex = 3;
         Button6.Text = "楕円";
         Button6.UseVisualStyleBackColor = true;
+        Button6.Click += Button6_Click;
         Button5.Location = new Point(6, 21);
         Button5.Name = "Button5";
         Button5.Size = new Size(79, 24);
         Button5.TabIndex = 2;
         Button5.Text = "線";
         Button5.UseVisualStyleBackColor = true;
+        Button5.Click += Button5_Click;
         GroupBox3.Controls.Add(Button13);
         GroupBox3.Controls.Add(Button12);
         GroupBox3.Controls.Add(Button11);
@@ -713,18 +286,21 @@ public class Form1 : Form
         Button13.TabIndex = 10;
         Button13.Text = "印刷";
         Button13.UseVisualStyleBackColor = true;
+        Button13.Click += Button13_Click;
         Button12.Location = new Point(6, 48);
         Button12.Name = "Button12";
         Button12.Size = new Size(79, 24);
         Button12.TabIndex = 9;
         Button12.Text = "用紙設定";
         Button12.UseVisualStyleBackColor = true;
+        Button12.Click += Button12_Click;
         Button11.Location = new Point(6, 18);
         Button11.Name = "Button11";
         Button11.Size = new Size(79, 24);
         Button11.TabIndex = 8;
         Button11.Text = "設定";
         Button11.UseVisualStyleBackColor = true;
+        Button11.Click += Button11_Click;
         GroupBox4.Controls.Add(Button15);
         GroupBox4.Controls.Add(Label1);
         GroupBox4.Controls.Add(Button14);
@@ -740,6 +316,7 @@ public class Form1 : Form
         Button15.TabIndex = 13;
         Button15.Text = "メモリクリア";
         Button15.UseVisualStyleBackColor = true;
+        Button15.Click += Button15_Click;
         Label1.AutoSize = true;
         Label1.Location = new Point(13, 23);
         Label1.Name = "Label1";
@@ -752,6 +329,7 @@ public class Form1 : Form
         Button14.TabIndex = 11;
         Button14.Text = "削除";
         Button14.UseVisualStyleBackColor = true;
+        Button14.Click += Button14_Click;
         AutoScaleDimensions = new SizeF(6f, 12f);
         AutoScaleMode = AutoScaleMode.Font;
         ClientSize = new Size(903, 519);
