@@ -304,7 +304,7 @@ Public Class Form1
     End Sub
 
 
-    Private Sub k8_KeyPress(sender As Object, e As KeyPressEventArgs) Handles kk1.KeyPress
+    Private Sub kk1_KeyPress(sender As Object, e As KeyPressEventArgs) Handles kk1.KeyPress
         Dim I As Integer = Asc(e.KeyChar)
         ' Only the digits "0" through "9", Backspace and Enter get through; any other keystroke is
         ' swallowed. Pasted text never raises KeyPress, so the total must still cope with
@@ -318,7 +318,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub k7_KeyPress(sender As Object, e As KeyPressEventArgs) Handles kk2.KeyPress
+    Private Sub kk2_KeyPress(sender As Object, e As KeyPressEventArgs) Handles kk2.KeyPress
         Dim I As Integer = Asc(e.KeyChar)
         If (I < Asc("0") Or I > Asc("9")) Then
             If I <> Asc(vbBack) Then
@@ -329,7 +329,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub k6_KeyPress(sender As Object, e As KeyPressEventArgs) Handles kk3.KeyPress
+    Private Sub kk3_KeyPress(sender As Object, e As KeyPressEventArgs) Handles kk3.KeyPress
         Dim I As Integer = Asc(e.KeyChar)
         If (I < Asc("0") Or I > Asc("9")) Then
             If I <> Asc(vbBack) Then
@@ -340,7 +340,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub k5_KeyPress(sender As Object, e As KeyPressEventArgs) Handles kk4.KeyPress
+    Private Sub kk4_KeyPress(sender As Object, e As KeyPressEventArgs) Handles kk4.KeyPress
         Dim I As Integer = Asc(e.KeyChar)
         If (I < Asc("0") Or I > Asc("9")) Then
             If I <> Asc(vbBack) Then
@@ -351,7 +351,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub k4_KeyPress(sender As Object, e As KeyPressEventArgs) Handles kk5.KeyPress
+    Private Sub kk5_KeyPress(sender As Object, e As KeyPressEventArgs) Handles kk5.KeyPress
         Dim I As Integer = Asc(e.KeyChar)
         If (I < Asc("0") Or I > Asc("9")) Then
             If I <> Asc(vbBack) Then
@@ -362,7 +362,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub k3_KeyPress(sender As Object, e As KeyPressEventArgs) Handles kk6.KeyPress
+    Private Sub kk6_KeyPress(sender As Object, e As KeyPressEventArgs) Handles kk6.KeyPress
         Dim I As Integer = Asc(e.KeyChar)
         If (I < Asc("0") Or I > Asc("9")) Then
             If I <> Asc(vbBack) Then
@@ -373,7 +373,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub k2_KeyPress(sender As Object, e As KeyPressEventArgs) Handles kk7.KeyPress
+    Private Sub kk7_KeyPress(sender As Object, e As KeyPressEventArgs) Handles kk7.KeyPress
         Dim I As Integer = Asc(e.KeyChar)
         If (I < Asc("0") Or I > Asc("9")) Then
             If I <> Asc(vbBack) Then
@@ -384,7 +384,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub k1_KeyPress(sender As Object, e As KeyPressEventArgs) Handles kk8.KeyPress
+    Private Sub kk8_KeyPress(sender As Object, e As KeyPressEventArgs) Handles kk8.KeyPress
         Dim I As Integer = Asc(e.KeyChar)
         If (I < Asc("0") Or I > Asc("9")) Then
             If I <> Asc(vbBack) Then
