@@ -64,11 +64,11 @@ Partial Class Form1
         Me.CoMain1.GRID_WH = 5.0!
         Me.CoMain1.H_YAZI = 5.0!
         Me.CoMain1.LINE_COLOR = System.Drawing.Color.Black
-        Me.CoMain1.LINE_WIDTH = CType(0, Short)
+        Me.CoMain1.LINE_WIDTH = 0.0!
         Me.CoMain1.Location = New System.Drawing.Point(3, 57)
         Me.CoMain1.Name = "CoMain1"
         Me.CoMain1.NURI_COLOR = System.Drawing.Color.Blue
-        Me.CoMain1.P_L_TYPE = CType(0, Short)
+        Me.CoMain1.P_L_TYPE = 0
         Me.CoMain1.P_MENU3 = True
         Me.CoMain1.S_MENU5 = True
         Me.CoMain1.S_MENU6 = True
