@@ -570,7 +570,7 @@ Partial Public Class coMain
             .DEL_FLG = False
 
             .LW = 0
-            .TYPE = 7 ''' イメージ
+            .TYPE = ENT_TYPE.IMG ''' イメージ
 
             .iX = PX
             .iY = PY
@@ -628,7 +628,7 @@ Partial Public Class coMain
             .DEL_FLG = False
 
             .LW = 0
-            .TYPE = 7 ''' イメージ
+            .TYPE = ENT_TYPE.IMG ''' イメージ
 
             .iX = PX
             .iY = PY
@@ -677,7 +677,7 @@ Partial Public Class coMain
             .DEL_FLG = False
 
             .LW = 0
-            .TYPE = 7 ''' イメージ
+            .TYPE = ENT_TYPE.IMG ''' イメージ
 
             .iX = PX
             .iY = PY
@@ -726,7 +726,7 @@ Partial Public Class coMain
             U_INDEX += 1
             .DEL_FLG = False
             .LW = 0
-            .TYPE = 7 ''' イメージ
+            .TYPE = ENT_TYPE.IMG ''' イメージ
             .iX = PX
             .iY = PY
             .iW = W
@@ -766,7 +766,7 @@ Partial Public Class coMain
             .INDEX_ID = U_INDEX
             U_INDEX += 1
             .DEL_FLG = False
-            .TYPE = 6
+            .TYPE = ENT_TYPE.POLY
             .CLR1 = CL1
             .CLR2 = CL2
             .CLR3 = CL3
@@ -805,7 +805,7 @@ Partial Public Class coMain
             .INDEX_ID = U_INDEX
             U_INDEX += 1
             .DEL_FLG = False
-            .TYPE = 6
+            .TYPE = ENT_TYPE.POLY
             .CLR1 = CL1
             .CLR2 = CL2
             .CLR3 = CL3
@@ -851,7 +851,7 @@ Partial Public Class coMain
             .INDEX_ID = U_INDEX
             U_INDEX += 1
             .DEL_FLG = False
-            .TYPE = 4
+            .TYPE = ENT_TYPE.YAZI
             .CLR1 = CLR
             .CLR2 = CLG
             .CLR3 = CLB
@@ -902,7 +902,7 @@ Partial Public Class coMain
             .INDEX_ID = U_INDEX
             U_INDEX += 1
             .DEL_FLG = False
-            .TYPE = 4
+            .TYPE = ENT_TYPE.YAZI
             .CLR1 = CLR
             .CLR2 = CLG
             .CLR3 = CLB

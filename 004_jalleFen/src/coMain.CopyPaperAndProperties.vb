@@ -181,33 +181,33 @@ St2:
                     ' F_POINT gets its own new array, so shifting the copy's points leaves the
                     ' original's untouched. Any field not listed keeps its default value in the
                     ' copy.
-                    If .TYPE <> 6 Then
+                    If .TYPE <> ENT_TYPE.POLY Then
                         ACOM1(RT1) = ENT_DATA(i)
                     End If
 
                     ACOM1(RT1).TYPE = .TYPE
 
                     Select Case .TYPE
-                        Case 1
+                        Case ENT_TYPE.LINE
                             ACOM1(RT1).P1X = .P1X + CPX
                             ACOM1(RT1).P1Y = .P1Y + CPY
                             ACOM1(RT1).P2X = .P2X + CPX
                             ACOM1(RT1).P2Y = .P2Y + CPY
-                        Case 2
+                        Case ENT_TYPE.Rect
                             ACOM1(RT1).S1X = .S1X + CPX
                             ACOM1(RT1).S1Y = .S1Y + CPY
-                        Case 3
+                        Case ENT_TYPE.Ellipse
                             ACOM1(RT1).D1X = .D1X + CPX
                             ACOM1(RT1).D1Y = .D1Y + CPY
-                        Case 4
+                        Case ENT_TYPE.YAZI
                             ACOM1(RT1).ya1X = .ya1X + CPX
                             ACOM1(RT1).ya1Y = .ya1Y + CPY
                             ACOM1(RT1).ya2X = .ya2X + CPX
                             ACOM1(RT1).ya2Y = .ya2Y + CPY
-                        Case 5
+                        Case ENT_TYPE.TEXT
                             ACOM1(RT1).TPX = .TPX + CPX
                             ACOM1(RT1).TPY = .TPY + CPY
-                        Case 6
+                        Case ENT_TYPE.POLY
                             ACOM1(RT1).INDEX_ID = .INDEX_ID
 
                             ACOM1(RT1).CL = .CL
@@ -228,7 +228,7 @@ St2:
                                 ACOM1(RT1).F_POINT(PTS).X = .F_POINT(PTS).X + CPX
                                 ACOM1(RT1).F_POINT(PTS).Y = .F_POINT(PTS).Y + CPY
                             Next
-                        Case 7
+                        Case ENT_TYPE.IMG
                             ACOM1(RT1).iX = .iX + CPX
                             ACOM1(RT1).iY = .iY + CPY
                     End Select
@@ -438,7 +438,7 @@ Snx2:
             End If
 
             Select Case ENT_DATA(RET).TYPE
-                Case 1, 6, 7
+                Case ENT_TYPE.LINE, ENT_TYPE.POLY, ENT_TYPE.IMG
                     Dim fm1 As New fmProp1
                     With fm1
                         ' Types 1, 6 and 7 get no fill, so the fill controls are disabled.
@@ -473,7 +473,7 @@ Snx2:
                     End If
 
 
-                Case 2, 3, 4
+                Case ENT_TYPE.Rect, ENT_TYPE.Ellipse, ENT_TYPE.YAZI
                     Dim fm1 As New fmProp1
 
                     G_PROP_CL_INDEX1 = ENT_DATA(RET).CLR1
@@ -517,7 +517,7 @@ Snx2:
                         SERCH_OFF()
                     End If
 
-                Case 5
+                Case ENT_TYPE.TEXT
                     Dim fm1 As New fmTEXT_EDIT
 
                     G_PROP_CL_INDEX1 = ENT_DATA(RET).CLR1

@@ -27,14 +27,14 @@ Partial Public Class coMain
 
 				Select Case .TYPE
 
-					Case 1	'<< Á¸ >> 
+					Case ENT_TYPE.LINE	'<< Á¸ >> 
 						If .SFL = True Then
 							DRAW_LINE_H(g, .P1X, .P1Y, .P2X, .P2Y, GET_COLOR(.CL), .LW)
 						Else
 							DRAW_LINE(g, .P1X, .P1Y, .P2X, .P2Y, .CLR1, .CLR2, .CLR3, .LW, .LTYPE)
 						End If
 
-					Case 2	'<< ãÈå` >>
+					Case ENT_TYPE.Rect	'<< ãÈå` >>
 						If .SFL = True Then
 							' With 13 arguments this call resolves to the RGB overload of
 							' DRAW_RECT_H, not the one taking a Color.
@@ -42,14 +42,14 @@ Partial Public Class coMain
 						Else
 							DRAW_RECT(g, .S1X, .S1Y, .Width, .Height, .CLR1, .CLR2, .CLR3, .LW, .CLN1, .CLN2, .CLN3, .N_FLG, .LTYPE)
 						End If
-					Case 3	'<< âÒâ~ >>
+					Case ENT_TYPE.Ellipse	'<< âÒâ~ >>
 						If .SFL = True Then
 							DRAW_ELLIPSE_H(g, .D1X, .D1Y, .dWidth, .dHeight, .CLR1, .CLR2, .CLR3, .LW, .CLN1, .CLN2, .CLN3, .N_FLG)
 						Else
 							DRAW_ELLIPSE(g, .D1X, .D1Y, .dWidth, .dHeight, .CLR1, .CLR2, .CLR3, .LW, .CLN1, .CLN2, .CLN3, .N_FLG, .LTYPE)
 						End If
 
-					Case 4	'<<ñÓàÛ>>
+					Case ENT_TYPE.YAZI	'<<ñÓàÛ>>
 						If .SFL = True Then
 							DRAW_YAZI_H(g, .ya1X, .ya1Y, .ya2X, .ya2Y, .yaH, .yaH2, .yaL, .CLR1, .CLR2, .CLR3, .LW, .CLN1, .CLN2, .CLN3, .N_FLG)
 						Else
@@ -57,7 +57,7 @@ Partial Public Class coMain
 
 						End If
 
-					Case 5	'<< ï∂éö >>
+					Case ENT_TYPE.TEXT	'<< ï∂éö >>
 						If .SFL = True Then
 							' Selected text is drawn with a fixed 255, 0, 0 rather than the stored
 							' colour.
@@ -66,14 +66,14 @@ Partial Public Class coMain
 							DRAW_TEXT2(g, .STR, .ANG, .JUST, .TPX, .TPY, .TX_SIZE, .M_HABA, .CLR1, .CLR2, .CLR3, .M_FONT)
 						End If
 
-					Case 6	'<< é©óRê¸ >>
+					Case ENT_TYPE.POLY	'<< é©óRê¸ >>
 						If .SFL = True Then
 							DRAW_FREE_LINE_H(g, .F_POINT, GET_COLOR(.CL), .LW, .CL2)
 						Else
 							DRAW_FREE_LINE(g, .F_POINT, .CLR1, .CLR2, .CLR3, .LW, .LTYPE)
 						End If
 
-					Case 7	'<< âÊëú >>
+					Case ENT_TYPE.IMG	'<< âÊëú >>
 						If .SFL = True Then
 							DRAW_IMG_H(g, .iX, .iY, .iBmp, .iW, .iH)
 						Else

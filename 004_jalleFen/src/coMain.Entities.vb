@@ -27,7 +27,7 @@ Partial Public Class coMain
             ID = G_BASE_ID : .BASE_ID = G_BASE_ID : G_BASE_ID += 1
             .INDEX_ID = U_INDEX : U_INDEX += 1
             .DEL_FLG = False
-            .TYPE = 1
+            .TYPE = ENT_TYPE.LINE
             .CLR1 = CLR
             .CLR2 = CLG
             .CLR3 = CLB
@@ -71,7 +71,7 @@ Partial Public Class coMain
             ID = G_BASE_ID : .BASE_ID = G_BASE_ID : G_BASE_ID += 1
             .INDEX_ID = U_INDEX : U_INDEX += 1
             .DEL_FLG = False
-            .TYPE = 1
+            .TYPE = ENT_TYPE.LINE
             .CLR1 = CLR
             .CLR2 = CLG
             .CLR3 = CLB
@@ -104,7 +104,7 @@ Partial Public Class coMain
             ID = G_BASE_ID : .BASE_ID = G_BASE_ID : G_BASE_ID += 1
             .INDEX_ID = U_INDEX : U_INDEX += 1
             .DEL_FLG = False
-            .TYPE = 2
+            .TYPE = ENT_TYPE.Rect
             .CLR1 = CLR
             .CLR2 = CLG
             .CLR3 = CLB
@@ -141,7 +141,7 @@ Partial Public Class coMain
             ID = G_BASE_ID : .BASE_ID = G_BASE_ID : G_BASE_ID += 1
             .INDEX_ID = U_INDEX : U_INDEX += 1
             .DEL_FLG = False
-            .TYPE = 2
+            .TYPE = ENT_TYPE.Rect
             .CLR1 = CLR
             .CLR2 = CLG
             .CLR3 = CLB
@@ -178,7 +178,7 @@ Partial Public Class coMain
             ID = G_BASE_ID : .BASE_ID = G_BASE_ID : G_BASE_ID += 1
             .INDEX_ID = U_INDEX : U_INDEX += 1
             .DEL_FLG = False
-            .TYPE = 3
+            .TYPE = ENT_TYPE.Ellipse
             .CLR1 = CL1
             .CLR2 = CL2
             .CLR3 = CL3
@@ -215,7 +215,7 @@ Partial Public Class coMain
             ID = G_BASE_ID : .BASE_ID = G_BASE_ID : G_BASE_ID += 1
             .INDEX_ID = U_INDEX : U_INDEX += 1
             .DEL_FLG = False
-            .TYPE = 3
+            .TYPE = ENT_TYPE.Ellipse
             .CLR1 = CL1
             .CLR2 = CL2
             .CLR3 = CL3
@@ -252,7 +252,7 @@ Partial Public Class coMain
             ID = G_BASE_ID : .BASE_ID = G_BASE_ID : G_BASE_ID += 1
             .INDEX_ID = U_INDEX : U_INDEX += 1
             .DEL_FLG = False
-            .TYPE = 5
+            .TYPE = ENT_TYPE.TEXT
             .CLR1 = CL1
             .CLR2 = CL2
             .CLR3 = CL3
@@ -290,7 +290,7 @@ Partial Public Class coMain
             ID = G_BASE_ID : .BASE_ID = G_BASE_ID : G_BASE_ID += 1
             .INDEX_ID = U_INDEX : U_INDEX += 1
             .DEL_FLG = False
-            .TYPE = 5
+            .TYPE = ENT_TYPE.TEXT
             .CLR1 = CL1
             .CLR2 = CL2
             .CLR3 = CL3
@@ -451,22 +451,22 @@ Partial Public Class coMain
             ENT.ANG_X = .ANG_X
             ENT.ANG_Y = .ANG_Y
             Select Case ENT.TYPE
-                Case 1   '直線
+                Case ENT_TYPE.LINE   '直線
                     ENT.P1X = .P1X
                     ENT.P1Y = .P1Y
                     ENT.P2X = .P2X
                     ENT.P2Y = .P2Y
-                Case 2   '四角
+                Case ENT_TYPE.Rect   '四角
                     ENT.S1X = .S1X
                     ENT.S1Y = .S1Y
                     ENT.Width = .Width
                     ENT.Height = .Height
-                Case 3  '楕円
+                Case ENT_TYPE.Ellipse  '楕円
                     ENT.D1X = .D1X
                     ENT.D1Y = .D1Y
                     ENT.dWidth = .dWidth
                     ENT.dHeight = .dHeight
-                Case 4   'Ｙ型引出線
+                Case ENT_TYPE.YAZI   'Ｙ型引出線
                     ENT.ya1X = .ya1X
                     ENT.ya1Y = .ya1Y
                     ENT.ya2X = .ya2X
@@ -474,7 +474,7 @@ Partial Public Class coMain
                     ENT.yaH = .yaH
                     ENT.yaH2 = .yaH2
                     ENT.yaL = .yaL
-                Case 5  'TEXT
+                Case ENT_TYPE.TEXT  'TEXT
                     ENT.TPX = .TPX
                     ENT.TPY = .TPY
                     ENT.STR = .STR
@@ -482,14 +482,14 @@ Partial Public Class coMain
                     ENT.M_FONT = .M_FONT
                     ENT.JUST = .JUST
                     ENT.M_HABA = .M_HABA
-                Case 6  '（多角形) 複数個の座標を配列で取得
+                Case ENT_TYPE.POLY  '（多角形) 複数個の座標を配列で取得
                     ' ENT.F_POINT is cut to one element on the first pass and regrown point by
                     ' point. Any longer array in ENT is replaced by the stored points.
                     For i = 0 To .F_POINT.Length - 1
                         ReDim Preserve ENT.F_POINT(i)
                         ENT.F_POINT(i) = .F_POINT(i)
                     Next
-                Case 7 '（図形) イメージ
+                Case ENT_TYPE.IMG '（図形) イメージ
                     ENT.iX = .iX
                     ENT.iY = .iY
                     ENT.iW = .iW
@@ -536,22 +536,22 @@ Partial Public Class coMain
                 e.ANG_X = .ANG_X
                 e.ANG_Y = .ANG_Y
                 Select Case e.TYPE
-                    Case 1   '直線
+                    Case ENT_TYPE.LINE   '直線
                         e.P1X = .P1X
                         e.P1Y = .P1Y
                         e.P2X = .P2X
                         e.P2Y = .P2Y
-                    Case 2   '四角
+                    Case ENT_TYPE.Rect   '四角
                         e.S1X = .S1X
                         e.S1Y = .S1Y
                         e.Width = .Width
                         e.Height = .Height
-                    Case 3  '楕円
+                    Case ENT_TYPE.Ellipse  '楕円
                         e.D1X = .D1X
                         e.D1Y = .D1Y
                         e.dWidth = .dWidth
                         e.dHeight = .dHeight
-                    Case 4   'Ｙ型引出線
+                    Case ENT_TYPE.YAZI   'Ｙ型引出線
                         e.ya1X = .ya1X
                         e.ya1Y = .ya1Y
                         e.ya2X = .ya2X
@@ -559,7 +559,7 @@ Partial Public Class coMain
                         e.yaH = .yaH
                         e.yaH2 = .yaH2
                         e.yaL = .yaL
-                    Case 5  'TEXT
+                    Case ENT_TYPE.TEXT  'TEXT
                         e.TPX = .TPX
                         e.TPY = .TPY
                         e.STR = .STR
@@ -567,12 +567,12 @@ Partial Public Class coMain
                         e.M_FONT = .M_FONT
                         e.JUST = .JUST
                         e.M_HABA = .M_HABA
-                    Case 6  '（多角形) 複数個の座標を配列で取得
+                    Case ENT_TYPE.POLY  '（多角形) 複数個の座標を配列で取得
                         For j As Integer = 0 To .F_POINT.Length - 1
                             ReDim Preserve e.F_POINT(j)
                             e.F_POINT(j) = ENT_DATA(i).F_POINT(j)
                         Next
-                    Case 7 '（図形) イメージ
+                    Case ENT_TYPE.IMG '（図形) イメージ
                         e.iX = .iX
                         e.iY = .iY
                         e.iW = .iW

@@ -118,7 +118,7 @@ Partial Public Class coMain
                             ' matching G_D_* id, handle code and DN flag, plus an anchor in
                             ' G_SER_*, and then returns.
                             Select Case ENT_DATA(s_ID).TYPE
-                                Case 1
+                                Case ENT_TYPE.LINE
                                     S_LINE_FLG = CHECK_LINE_P(HIT_X, HIT_Y, s_ID)
 
                                     If S_LINE_FLG = 1 Then
@@ -147,7 +147,7 @@ Partial Public Class coMain
                                         Exit Sub
                                     End If
 
-                                Case 6
+                                Case ENT_TYPE.POLY
                                     S_LINE_FLG = CHECK_F_LINE_P(HIT_X, HIT_Y, s_ID)
                                     If S_LINE_FLG = 1 Then
                                         G_D_FLINE_ID = s_ID
@@ -160,7 +160,7 @@ Partial Public Class coMain
                                         Exit Sub
                                     End If
 
-                                Case 5
+                                Case ENT_TYPE.TEXT
                                     S_LINE_FLG = CHECK_TEXT_P(HIT_X, HIT_Y, s_ID)
 
                                     If S_LINE_FLG = 1 Then
@@ -172,7 +172,7 @@ Partial Public Class coMain
                                         Exit Sub
                                     End If
 
-                                Case 4
+                                Case ENT_TYPE.YAZI
                                     S_LINE_FLG = CHECK_YAZI_P(HIT_X, HIT_Y, s_ID)
                                     If S_LINE_FLG = 1 Then
                                         G_D_YAZI_ID = s_ID
@@ -200,7 +200,7 @@ Partial Public Class coMain
                                         Exit Sub
                                     End If
 
-                                Case 2
+                                Case ENT_TYPE.Rect
                                     S_LINE_FLG = CHECK_RECT_P(HIT_X, HIT_Y, s_ID)
                                     If S_LINE_FLG = 1 Then
                                         G_D_RECT_ID = s_ID
@@ -278,7 +278,7 @@ Partial Public Class coMain
 
                                     End If
 
-                                Case 3
+                                Case ENT_TYPE.Ellipse
                                     S_LINE_FLG = CHECK_ELLIPSE_P(HIT_X, HIT_Y, s_ID)
                                     If S_LINE_FLG = 1 Then
                                         G_D_ELLIPSE_ID = s_ID
@@ -348,7 +348,7 @@ Partial Public Class coMain
                                         Exit Sub
 
                                     End If
-                                Case 7
+                                Case ENT_TYPE.IMG
                                     S_LINE_FLG = CHECK_IMAGE_P(HIT_X, HIT_Y, s_ID)
                                     If S_LINE_FLG = 1 Then
                                         G_D_IMAGE_ID = s_ID

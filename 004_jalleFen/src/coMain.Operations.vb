@@ -486,7 +486,7 @@ Partial Public Class coMain
                         .SFL = False                                '選択データの選択FLGを下ろす
 
                         Select Case .TYPE                           '幾何情報毎に情報を設定
-                            Case 1                                  '直線
+                            Case ENT_TYPE.LINE                      '直線
 
                                 With S_ENT2(s2ent_n)
                                     .P1X = ENT_DATA(i).P1X + myu
@@ -495,21 +495,21 @@ Partial Public Class coMain
                                     .P2Y = ENT_DATA(i).P2Y + myv
                                 End With
 
-                            Case 2                                  '寸法
+                            Case ENT_TYPE.Rect                      '四角
 
                                 With S_ENT2(s2ent_n)
                                     .S1X = ENT_DATA(i).S1X + myu
                                     .S1Y = ENT_DATA(i).S1Y + myv
                                 End With
 
-                            Case 3                                  'ＤＩＭ
+                            Case ENT_TYPE.Ellipse                   '楕円
 
                                 With S_ENT2(s2ent_n)
                                     .D1X = ENT_DATA(i).D1X + myu
                                     .D1Y = ENT_DATA(i).D1Y + myv
                                 End With
 
-                            Case 4                                  '矢印
+                            Case ENT_TYPE.YAZI                      '矢印
 
                                 With S_ENT2(s2ent_n)
                                     .ya1X = ENT_DATA(i).ya1X + myu
@@ -518,14 +518,14 @@ Partial Public Class coMain
                                     .ya2Y = ENT_DATA(i).ya2Y + myv
                                 End With
 
-                            Case 5                                  '矢印
+                            Case ENT_TYPE.TEXT                      '文字
 
                                 With S_ENT2(s2ent_n)
                                     .TPX = ENT_DATA(i).TPX + myu
                                     .TPY = ENT_DATA(i).TPY + myv
                                 End With
 
-                            Case 6                                  '図形
+                            Case ENT_TYPE.POLY                      '図形
 
                                 With S_ENT2(s2ent_n)
                                     .CL = ENT_DATA(i).CL
@@ -553,7 +553,7 @@ Partial Public Class coMain
 
                                 End With
 
-                            Case 7                                  '原点
+                            Case ENT_TYPE.IMG                       '画像
 
                                 With S_ENT2(s2ent_n)
                                     .iX = ENT_DATA(i).iX + myu

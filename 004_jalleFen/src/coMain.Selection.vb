@@ -28,39 +28,39 @@ Partial Public Class coMain
                 If .DEL_FLG = True Then GoTo SKIP
                 If .E_Lock = True Then GoTo SKIP
                 Select Case .TYPE
-                    Case 1
+                    Case ENT_TYPE.LINE
                         ' INDEX_ID is passed on as the index into ENT_DATA by every hit test, so
                         ' each entity's INDEX_ID must equal its position in ENT_DATA.
                         If SERCH_LINE(g, .INDEX_ID, DX, DY) = True Then
                             Return .INDEX_ID
                         End If
 
-                    Case 2
+                    Case ENT_TYPE.Rect
                         If SERCH_RECTANG(g, .INDEX_ID, DX, DY) = True Then
                             Return .INDEX_ID
                         End If
 
-                    Case 3
+                    Case ENT_TYPE.Ellipse
                         If SERCH_ELLIPSE(g, .INDEX_ID, DX, DY) = True Then
                             Return .INDEX_ID
                         End If
 
-                    Case 4
+                    Case ENT_TYPE.YAZI
                         If SERCH_YAZI(g, .INDEX_ID, DX, DY) = True Then
                             Return .INDEX_ID
                         End If
 
-                    Case 5
+                    Case ENT_TYPE.TEXT
                         If SERCH_TEXT(g, .INDEX_ID, DX, DY) = True Then
                             Return .INDEX_ID
                         End If
 
-                    Case 6
+                    Case ENT_TYPE.POLY
                         If SERCH_FREE_LINE(g, .INDEX_ID, DX, DY) = True Then
                             Return .INDEX_ID
                         End If
 
-                    Case 7
+                    Case ENT_TYPE.IMG
                         If SERCH_IMG(g, .INDEX_ID, DX, DY) = True Then
                             Return .INDEX_ID
                         End If

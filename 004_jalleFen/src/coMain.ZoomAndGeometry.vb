@@ -28,40 +28,40 @@ Partial Public Class coMain
                 If .E_Lock = True Then Continue For
                 If Not .SFL Then Continue For
                 Select Case .TYPE
-                    Case 1 'プロットデータがライン
+                    Case ENT_TYPE.LINE 'プロットデータがライン
                         X1 = .P1X + IX : Y1 = .P1Y + IY
                         X2 = .P2X + IX : Y2 = .P2Y + IY
                         DRAW_LINE_H(g, X1, Y1, X2, Y2, GET_COLOR(.CL), .LW)
 
-                    Case 2 'プロットデータが四角
+                    Case ENT_TYPE.Rect 'プロットデータが四角
                         X3 = .S1X + IX : Y3 = .S1Y + IY
                         DRAW_RECT_H(g, X3, Y3, _
                                     .Width, .Height, _
                                     .CLR1, .CLR2, .CLR3, _
                                     .LW, .CLN1, .CLN2, .CLN3, _
                                     .N_FLG)
-                    Case 3 'プロットデータが円・楕円
+                    Case ENT_TYPE.Ellipse 'プロットデータが円・楕円
                         X3 = .D1X + IX : Y3 = .D1Y + IY
                         DRAW_ELLIPSE_H(g, X3, Y3, _
                                        .dWidth, .dHeight, _
                                        .CLR1, .CLR2, .CLR3, _
                                        .LW, .CLN1, .CLN2, .CLN3, _
                                        .N_FLG)
-                    Case 4
+                    Case ENT_TYPE.YAZI
                         X1 = .ya1X + IX : Y1 = .ya1Y + IY
                         X2 = .ya2X + IX : Y2 = .ya2Y + IY
                         DRAW_YAZI_H(g, X1, Y1, X2, Y2, .yaH, .yaH2, .yaL, .CLR1, .CLR2, .CLR3, .LW, .CLN1, .CLN2, .CLN3, .N_FLG)
-                    Case 5
+                    Case ENT_TYPE.TEXT
                         X1 = .TPX + IX : Y1 = .TPY + IY
                         DRAW_TEXT2_H(g, .STR, .ANG, .JUST, X1, Y1, .TX_SIZE, .M_HABA, &HFF, 0, 0, .M_FONT)
-                    Case 6
+                    Case ENT_TYPE.POLY
                         For ii As Integer = 0 To .F_POINT.Length - 1
                             ReDim Preserve pP(ii)
                             pP(ii).X = .F_POINT(ii).X + IX
                             pP(ii).Y = .F_POINT(ii).Y + IY
                         Next ii
                         DRAW_FREE_LINE_H(g, pP, GET_COLOR(.CL), .LW, .CL2)
-                    Case 7
+                    Case ENT_TYPE.IMG
                         X1 = .iX + IX : Y1 = .iY + IY
                         DRAW_IMG_H(g, X1, Y1, .iBmp, .iW, .iH)
                 End Select
@@ -83,13 +83,13 @@ Partial Public Class coMain
         If P1X < P2X And P1Y < P2Y Then SX = P1X : SY = P1Y : EX = P2X : EY = P2Y
         If P1X > P2X And P1Y < P2Y Then SX = P2X : SY = P1Y : EX = P1X : EY = P2Y
         Select Case ENT.TYPE
-            Case 1 : CHECK_ENT = CHECK_LINE(SX, SY, EX, EY, ENT)
-            Case 2 : CHECK_ENT = CHECK_RECT(SX, SY, EX, EY, ENT)
-            Case 3 : CHECK_ENT = CHECK_ELLPSE(SX, SY, EX, EY, ENT)
-            Case 4 : CHECK_ENT = CHECK_YAZI(SX, SY, EX, EY, ENT)
-            Case 5 : CHECK_ENT = CHECK_MOJI(SX, SY, EX, EY, ENT)
-            Case 6 : CHECK_ENT = CHECK_FREELINE(SX, SY, EX, EY, ENT)
-            Case 7 : CHECK_ENT = CHECK_IMG(SX, SY, EX, EY, ENT)
+            Case ENT_TYPE.LINE : CHECK_ENT = CHECK_LINE(SX, SY, EX, EY, ENT)
+            Case ENT_TYPE.Rect : CHECK_ENT = CHECK_RECT(SX, SY, EX, EY, ENT)
+            Case ENT_TYPE.Ellipse : CHECK_ENT = CHECK_ELLPSE(SX, SY, EX, EY, ENT)
+            Case ENT_TYPE.YAZI : CHECK_ENT = CHECK_YAZI(SX, SY, EX, EY, ENT)
+            Case ENT_TYPE.TEXT : CHECK_ENT = CHECK_MOJI(SX, SY, EX, EY, ENT)
+            Case ENT_TYPE.POLY : CHECK_ENT = CHECK_FREELINE(SX, SY, EX, EY, ENT)
+            Case ENT_TYPE.IMG : CHECK_ENT = CHECK_IMG(SX, SY, EX, EY, ENT)
         End Select
 
     End Function
@@ -766,7 +766,7 @@ Partial Public Class coMain
     ''' non-Nothing ENT_DATA.
     ''' </summary>
     Private Function CHECK_IMG_SINGLE(ByVal DB_NO As Integer) As Boolean
-        If ENT_DATA(DB_NO).TYPE <> 7 Then
+        If ENT_DATA(DB_NO).TYPE <> ENT_TYPE.IMG Then
             Return False
         End If
         Dim MX As Integer = 0
