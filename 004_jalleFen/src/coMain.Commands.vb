@@ -150,8 +150,6 @@ Partial Public Class coMain
         COM_ID = COM_NO.FREE_LINE
         TBP8.Checked = True
 
-        Dim G1 As Cursor = Pic.Cursor
-
         ' The freehand cursor is built once from an embedded resource and reused.
         If PEN_CUR Is Nothing Then PEN_CUR = New Cursor(New IO.MemoryStream(My.Resources.enpitu2))
         Pic.Cursor = PEN_CUR

@@ -22,12 +22,6 @@ Partial Public Class coMain
     Private Function SERCH_LINE(ByRef g As Graphics, ByVal DB_NO As Integer, _
                                ByVal P1X As Single, ByVal P1Y As Single) As Boolean
 
-        Dim LW As Integer
-
-
-        LW = mmTodot(ENT_DATA(DB_NO).LW)
-
-
         Dim sagyo_angle As Double
         Dim FY2, FY1 As Single
         Dim FX2, FX1 As Single
@@ -104,12 +98,6 @@ Partial Public Class coMain
     '----------------------------------------------------------------------------------------------------
     Private Function SERCH_RECTANG(ByRef g As Graphics, ByVal DB_NO As Integer, _
                             ByVal P1X As Single, ByVal P1Y As Single) As Boolean
-
-        Dim LW As Integer
-
-
-        LW = mmTodot(ENT_DATA(DB_NO).LW)
-
 
         Dim sagyo_angle As Double
 
@@ -238,12 +226,8 @@ Partial Public Class coMain
     Private Function SERCH_ELLIPSE(ByRef g As Graphics, ByVal DB_NO As Integer, _
                               ByVal P1X As Single, ByVal P1Y As Single) As Boolean
 
-        Dim LW As Integer
-
         Dim r As RectangleF
 
-
-        LW = mmTodot(ENT_DATA(DB_NO).LW)
 
         Dim gPath As New GraphicsPath()
         Dim istrue As Boolean = False

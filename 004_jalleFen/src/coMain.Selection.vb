@@ -16,7 +16,6 @@ Partial Public Class coMain
 
         If ENT_DATA Is Nothing Then Return -1
         Dim I As Integer
-        Dim ENT_MAX As Integer = ENT_DATA.Length - 1
 
         ' Highest SORT_ID comes first, so where shapes overlap the topmost one is found first. The
         ' sorted copy leaves ENT_DATA order untouched, and entries with equal SORT_ID keep their
@@ -222,7 +221,6 @@ SKIP:
     '*****************************************************************
     Private Function SERCH_FREE_LINE(ByRef g As Graphics, ByVal DB_NO As Integer, ByVal P1X As Single, ByVal P1Y As Single) As Boolean
 
-        Dim LW As Integer = CInt(mmTodot(ENT_DATA(DB_NO).LW))
         Dim TMPG As System.Drawing.Drawing2D.GraphicsPath = New System.Drawing.Drawing2D.GraphicsPath
         ' The band reaches S = 5 dots to each side of the stroke, 10 dots wide in all. It is
         ' converted to model units with dotTomm, so its size stays fixed in dots.
@@ -303,7 +301,6 @@ SKIP:
     '*****************************************************************
     Private Function SERCH_IMG(ByRef g As Graphics, ByVal DB_NO As Integer, ByVal P1X As Single, ByVal P1Y As Single) As Boolean
 
-        Dim LW As Integer = CInt(mmTodot(ENT_DATA(DB_NO).LW))
         ' ÉpÉXÉIÉuÉWÉFÉNÉgêîê∂
         Dim TMPG As System.Drawing.Drawing2D.GraphicsPath = New System.Drawing.Drawing2D.GraphicsPath
         Dim RET As Boolean = False
@@ -329,7 +326,6 @@ SKIP:
     '*****************************************************************
     Private Function SERCH_TEXT(ByRef g As Graphics, ByVal DB_NO As Integer, ByVal P1X As Single, ByVal P1Y As Single) As Boolean
 
-        Dim LW As Integer = CInt(mmTodot(ENT_DATA(DB_NO).LW))
         ' ÉpÉXÉIÉuÉWÉFÉNÉgÇêîê∂
         Dim TMPG As System.Drawing.Drawing2D.GraphicsPath = New System.Drawing.Drawing2D.GraphicsPath
         Dim TMPFONT As Font
@@ -351,7 +347,6 @@ SKIP:
             POINT1.Y = m_dy(.TPY)
             Dim TMPS As SizeF = g.MeasureString(.STR, TMPFONT, POINT1, myFormat)
 
-            Dim StrSizeX As Single = TMPS.Width
             Dim ranges() As CharacterRange = {New CharacterRange(0, .STR.Length)}
             myFormat.SetMeasurableCharacterRanges(ranges)
 
@@ -366,9 +361,6 @@ SKIP:
             ' The width is scaled by M_HABA. A 40-dot measured width with M_HABA 1.5 gives a
             ' 60-dot box.
             Dim W As Single = measureRect1.Width * .M_HABA
-
-            Dim HOSEI_X As Single = dotTomm(CInt(Math.Abs((TMPS.Width - measureRect1.Width) * .M_HABA) / 2.0#))
-            Dim HOSEI_Y As Single = dotTomm(CInt(Math.Abs(TMPS.Height - measureRect1.Height)))
 
             ' 4ì_ÇëSÇƒÇﬂ
             Dim PX As Single
@@ -518,7 +510,6 @@ SKIP:
 
     Private Function SERCH_YAZI(ByRef g As Graphics, ByVal DB_NO As Integer, ByVal P1X As Single, ByVal P1Y As Single) As Boolean
 
-        Dim LW As Integer = CInt(mmTodot(ENT_DATA(DB_NO).LW))
         ' ÉpÉXÉIÉuÉWÉFÉNÉgÇêîê∂
         Dim TMPG As System.Drawing.Drawing2D.GraphicsPath = New System.Drawing.Drawing2D.GraphicsPath
         Dim RET As Boolean

@@ -113,7 +113,6 @@ Partial Public Class coMain
     ''' </summary>
     Private Sub CHECK_MENU2()
         Dim tF As Boolean = False
-        tF = False
         If TBP1.Visible = True Then tF = True
         If TBP2.Visible = True Then tF = True
         If TBP3.Visible = True Then tF = True
@@ -405,7 +404,6 @@ Partial Public Class coMain
             OP_GET = 2
             Return 99
         End If
-        Dim lc As Cursor = Pic.Cursor
         Pic.Cursor = Cursors.Cross
 
         OP_GET = -1
@@ -450,7 +448,6 @@ Partial Public Class coMain
             OP_GET = 2
             Return 99
         End If
-        Dim lc As Cursor = Pic.Cursor
         Dim mStream As New System.IO.MemoryStream(My.Resources.img)
         Dim IMG_CUR As New Cursor(mStream)
         Pic.Cursor = IMG_CUR
@@ -498,7 +495,6 @@ Partial Public Class coMain
             Return 99
         End If
 
-        Dim lc As Cursor = Pic.Cursor
         Pic.Cursor = Cursors.Cross
         ' D1 holds the anchor in dots. R1 and R2 both start at the anchor in millimetres.
         D1.X = m_dx(dpX)
@@ -554,7 +550,6 @@ Partial Public Class coMain
             Return 99
         End If
 
-        Dim lc As Cursor = Pic.Cursor
         Pic.Cursor = Cursors.Cross
 
         D1.X = m_dx(dpx)
@@ -605,8 +600,6 @@ Partial Public Class coMain
             ControlPaint.DrawReversibleFrame(theRectangle, Color.Yellow, FrameStyle.Dashed)
             Return 99
         End If
-
-        Dim lc As Cursor = Pic.Cursor
 
         Dim mStream As New System.IO.MemoryStream(My.Resources.img)
         Dim IMG_CUR As New Cursor(mStream)

@@ -13,8 +13,8 @@ Partial Public Class coMain
     ''' </summary>
     Private Function DRAW_SELECT_ENT(ByVal g As Graphics, ByVal IX As Single, ByVal IY As Single) As Boolean
         If ENT_DATA Is Nothing Then Return False
-        Dim X1, Y1, X2, Y2, W, H As Single
-        Dim X3, Y3, X4, Y4 As Single
+        Dim X1, Y1, X2, Y2 As Single
+        Dim X3, Y3 As Single
         Dim pP() As PointF = Nothing
         ' Entries are drawn in ascending SORT_ID, so higher SORT_ID paints on top. Order By is
         ' stable, so equal SORT_IDs keep array order.
