@@ -32,8 +32,6 @@ Public Class Form1
         Dim y2 As Single
         Dim co As Integer
 
-        Dim ret As Boolean
-
         ' The frame spans x from -95 to 95, which centres it on x = 0 where the title is placed.
         x1 = -95
         y1 = 138.5
