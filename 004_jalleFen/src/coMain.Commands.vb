@@ -1,7 +1,6 @@
 Imports System.ComponentModel
 
 Partial Public Class coMain
-    Inherits System.Windows.Forms.UserControl
 
 #Region "プロパティー"
 

@@ -8,7 +8,6 @@ Imports System.Drawing.Text
 
 
 Partial Public Class coMain
-    Inherits System.Windows.Forms.UserControl
 
 
     Private Function SET_USHIRO2() As Boolean

@@ -3,7 +3,6 @@ Option Explicit On
 Imports System.Drawing.Drawing2D
 
 Partial Public Class coMain
-	Inherits System.Windows.Forms.UserControl
 
 	Private Function DRAW_ENTITY(ByRef g As Graphics) As Boolean
 

@@ -3,7 +3,6 @@ Imports System.Drawing.Printing
 Imports System.Drawing.Drawing2D
 
 Partial Public Class coMain
-    Inherits System.Windows.Forms.UserControl
 
 
     ''' <summary>

@@ -3,7 +3,6 @@ Option Explicit On
 Imports System
 
 Partial Public Class coMain
-    Inherits System.Windows.Forms.UserControl
 
     ''' <summary>
     ''' Draws the bitmap stretched to W by H millimetres with its top-left at (P1X, P1Y), then a red

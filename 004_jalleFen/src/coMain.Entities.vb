@@ -2,7 +2,6 @@ Option Strict On
 Option Explicit On
 
 Partial Public Class coMain
-    Inherits System.Windows.Forms.UserControl
 
     '要素入力
     Public Function putLINE(ByVal P1x As Single, ByVal P1y As Single, ByVal P2x As Single, ByVal P2y As Single, ByVal CLR As Integer, ByVal CLG As Integer, ByVal CLB As Integer, ByVal LW As Single, ByVal L_TYPE As Integer) As Integer

@@ -2,7 +2,6 @@ Imports jalleFen.CsMain_DATA
 Imports System.Drawing.Printing
 
 Partial Public Class coMain
-    Inherits System.Windows.Forms.UserControl
 
 
     'Windows フォーム デザイナーで必要です。

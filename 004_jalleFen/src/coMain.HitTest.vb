@@ -9,7 +9,6 @@ Imports vb = Microsoft.VisualBasic
 Imports System.Drawing.Drawing2D
 
 Partial Public Class coMain
-    Inherits UserControl
 
 #Region "カーソル位置の図形検出"
 

@@ -3,7 +3,6 @@ Imports System.Math
 
 
 Partial Public Class coMain
-    Inherits System.Windows.Forms.UserControl
 
 #Region "【ビットマップ】イベント"
     ''' <summary>

@@ -1,7 +1,6 @@
 Imports System.Math
 
 Partial Public Class coMain
-    Inherits System.Windows.Forms.UserControl
 
     ''' <summary>
     ''' Draws the live feedback for each pointer move. This covers the rubber-band outlines for the

@@ -7,7 +7,6 @@ Imports System.Math
 Imports Microsoft.Win32
 
 Partial Public Class coMain
-    Inherits System.Windows.Forms.UserControl
 
 #Region "関数・サブルーチン"
 

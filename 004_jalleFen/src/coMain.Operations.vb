@@ -1,5 +1,4 @@
 Partial Public Class coMain
-    Inherits System.Windows.Forms.UserControl
 
     '--------------------------------------------------------------------------------
     '　機能：キャップタッチコマンド

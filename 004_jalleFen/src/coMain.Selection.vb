@@ -1,5 +1,4 @@
 Partial Public Class coMain
-    Inherits System.Windows.Forms.UserControl
 
 #Region " Windows Form ÉfÉUÉCÉöÅ[É^ÅõÉGÉâÅ[ÇÕççÇ†ÇËÇ‹Çπ ÇÒ "
 

@@ -1,7 +1,6 @@
 Imports System.Math
 
 Partial Public Class coMain
-    Inherits System.Windows.Forms.UserControl
 
     ''' <summary>
     ''' Assigning an ENTITY copies its fields, but F_POINT and iBmp are references, so the copy

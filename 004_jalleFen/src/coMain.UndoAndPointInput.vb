@@ -1,7 +1,6 @@
 Imports System.Drawing.Drawing2D
 
 Partial Public Class coMain
-    Inherits System.Windows.Forms.UserControl
 
     ''' <summary>
     ''' Replaces DATA with fresh copies of the entities not flagged as deleted and returns their

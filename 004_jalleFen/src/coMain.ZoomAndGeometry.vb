@@ -1,7 +1,6 @@
 Imports System.Math
 Imports jalleFen.CsMain_DATA
 Partial Public Class coMain
-    Inherits System.Windows.Forms.UserControl
 
 
 
