@@ -176,10 +176,9 @@ St2:
                 If .SFL Then
                     ReDim Preserve ACOM1(RT1)
 
-                    ' A type 6 entity is not copied whole. Only the fields below are set, and
-                    ' F_POINT gets its own new array, so shifting the copy's points leaves the
-                    ' original's untouched. Any field not listed keeps its default value in the
-                    ' copy.
+                    ' A POLY (freehand) entity is not copied whole. Only the fields below are set,
+                    ' and F_POINT gets its own new array, so shifting the copy's points leaves the
+                    ' original's untouched. Any field not listed keeps its default value in the copy.
                     If .TYPE <> ENT_TYPE.POLY Then
                         ACOM1(RT1) = ENT_DATA(i)
                     End If

@@ -475,7 +475,7 @@ Partial Public Class coMain
 
                         ReDim Preserve S_ENT2(s2ent_n)
                         ' Every entry is copied whole, so the moved shape keeps its sort order,
-                        ' lock and other fields; Case 6 below gives it its own point array.
+                        ' lock and other fields; the POLY case below gives it its own point array.
                         S_ENT2(s2ent_n) = ENT_DATA(i)
                         S_ENT2(s2ent_n).TYPE = .TYPE                'TYPE
                         ' INDEX_ID2 keeps the original's id; SET_UNDO below receives it to link
