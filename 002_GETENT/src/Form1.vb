@@ -8,12 +8,11 @@ Public Class Form1
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         '確認用
         '円
-        Dim flg As Boolean
-        flg = CoMain1.putELLIPSE(-140, 100, 20, 20, 0, 0, 0, 0, 0, 0, 0, 1, 0)
+        CoMain1.putELLIPSE(-140, 100, 20, 20, 0, 0, 0, 0, 0, 0, 0, 1, 0)
         '線
-        flg = CoMain1.putLINE(-110, 100, -110, 80, 0, 0, 0, 0, 0)
+        CoMain1.putLINE(-110, 100, -110, 80, 0, 0, 0, 0, 0)
         '四角
-        flg = CoMain1.putRECT(-80, 100, 20, 20, 0, 0, 0, 0, 0, 0, 0, 1, 4)
+        CoMain1.putRECT(-80, 100, 20, 20, 0, 0, 0, 0, 0, 0, 0, 1, 4)
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
