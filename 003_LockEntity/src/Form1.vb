@@ -16,12 +16,11 @@ Public Class Form1
 
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim ret As Boolean
-        ret = Me.CoMain1.SET_PAPER(1)
-        ret = Me.CoMain1.SET_PAPER_HOUKOU(1)
+        Me.CoMain1.SET_PAPER(1)
+        Me.CoMain1.SET_PAPER_HOUKOU(1)
 
 
-        ret = Draw_Page()
+        Draw_Page()
     End Sub
 
 
@@ -30,38 +29,37 @@ Public Class Form1
         Dim y1 As Single
         Dim x2 As Single
         Dim y2 As Single
-        Dim co As Integer
 
         ' The frame spans x from -95 to 95, which centres it on x = 0 where the title is placed.
         x1 = -95
         y1 = 138.5
         x2 = 190
         y2 = 277
-        co = CoMain1.putLockRECT(x1, y1, x2, y2, 0, 0, 0, 1.3, 0, 0, 0, 1, 0)
+        CoMain1.putLockRECT(x1, y1, x2, y2, 0, 0, 0, 1.3, 0, 0, 0, 1, 0)
 
 
         x1 = 0
         y1 = 123.5
         Dim str1 As String = "出張旅費清算書"
-        co = CoMain1.putLockTEXT(x1, y1, str1, 10, "ＭＳゴシック", 0, 0, 0, 5, 1.0, 0)
+        CoMain1.putLockTEXT(x1, y1, str1, 10, "ＭＳゴシック", 0, 0, 0, 5, 1.0, 0)
 
 
-        co = CoMain1.putLockLINE(-85, -50, -85, 100, 51, 173, 204, 0, 0)
-        co = CoMain1.putLockLINE(55, -50, 55, 100, 51, 173, 204, 0, 2)
-        co = CoMain1.putLockLINE(85, -50, 85, 100, 51, 173, 204, 0, 0)
+        CoMain1.putLockLINE(-85, -50, -85, 100, 51, 173, 204, 0, 0)
+        CoMain1.putLockLINE(55, -50, 55, 100, 51, 173, 204, 0, 2)
+        CoMain1.putLockLINE(85, -50, 85, 100, 51, 173, 204, 0, 0)
 
         ' Fourteen rules run from y = -30 to 100 in steps of 10. The eight expense rows are
         ' written at 95 down to 25, midway between rules, and the total at -40 sits between the
         ' rules at -50 and -30.
         Dim yy As Single = -30
         For i As Integer = 0 To 13
-            co = CoMain1.putLockLINE(-85, yy, 85, yy, 51, 173, 204, 0, 0)
+            CoMain1.putLockLINE(-85, yy, 85, yy, 51, 173, 204, 0, 0)
             yy = yy + 10
         Next
-        co = CoMain1.putLockLINE(-85, -50, 85, -50, 51, 173, 204, 0, 0)
+        CoMain1.putLockLINE(-85, -50, 85, -50, 51, 173, 204, 0, 0)
 
-        co = CoMain1.putLockTEXT(-85, -88.5, "fenvinor", 5, "ＭＳゴシック", 0, 0, 0, 1, 1.0, 0)
-        co = CoMain1.putLockTEXT(-85, -95.5, "ソフトウェア事業部", 4, "ＭＳゴシック", 0, 0, 0, 1, 0.8, 0)
+        CoMain1.putLockTEXT(-85, -88.5, "fenvinor", 5, "ＭＳゴシック", 0, 0, 0, 1, 1.0, 0)
+        CoMain1.putLockTEXT(-85, -95.5, "ソフトウェア事業部", 4, "ＭＳゴシック", 0, 0, 0, 1, 0.8, 0)
 
         Dim fnam As String = Path.Combine(GetAppPath(), "logo.jpg")
         ' The Bitmap constructor throws if logo.jpg is missing from the executable's folder, and
@@ -72,14 +70,14 @@ Public Class Form1
         Dim w As Single = ImageX.Height / ImageX.Width
         Dim ww As Single = 60
         Dim hh As Single = ww * w
-        co = CoMain1.putLockIMAGE(ImageX, -85, -114.5, ww, hh)
+        CoMain1.putLockIMAGE(ImageX, -85, -114.5, ww, hh)
         ImageX.Dispose()
 
         ' This 30-unit box spans x 55 to 85, leaving a 2-unit margin around the 26-unit stamp
         ' circle drawn from x 57.
-        co = CoMain1.putLockRECT(55, -88.5, 30, 30, 0, 0, 0, 0, 0, 0, 0, 1, 0)
+        CoMain1.putLockRECT(55, -88.5, 30, 30, 0, 0, 0, 0, 0, 0, 0, 1, 0)
 
-        co = CoMain1.putLockTEXT(50, -40, "合計", 5, "ＭＳゴシック", 0, 0, 0, 6, 1.0, 0)
+        CoMain1.putLockTEXT(50, -40, "合計", 5, "ＭＳゴシック", 0, 0, 0, 6, 1.0, 0)
         Return 1
     End Function
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
@@ -88,7 +86,7 @@ Public Class Form1
             ' not duplicated. Its parts are placed with putLock calls, and ERACE_LockID is the
             ' matching erase.
             For i As Integer = 0 To ID.Length - 1
-                Dim ret As Boolean = CoMain1.ERACE_LockID(ID(i))
+                CoMain1.ERACE_LockID(ID(i))
             Next
         End If
 
@@ -128,18 +126,18 @@ Public Class Form1
             ' nothing to erase.
             For i As Integer = 0 To kkID.Length - 1
                 If kkID(i) <> -99 Then
-                    Dim ret As Boolean = CoMain1.ERACE_ID(kkID(i), False)
+                    CoMain1.ERACE_ID(kkID(i), False)
                 End If
             Next
             For i As Integer = 0 To kID.Length - 1
                 If kID(i) <> -99 Then
-                    Dim ret As Boolean = CoMain1.ERACE_ID(kID(i), False)
+                    CoMain1.ERACE_ID(kID(i), False)
                 End If
             Next
 
             ' GOUKEI_ID only refers to a drawn item once kk_b is set, which is why the total is
             ' erased only inside this guard.
-            Dim ret1 As Boolean = CoMain1.ERACE_ID(GOUKEI_ID, False)
+            CoMain1.ERACE_ID(GOUKEI_ID, False)
 
         End If
 
